@@ -1,0 +1,45 @@
+Imports System.ComponentModel
+Imports System.Windows
+
+Public Class MenuArchivoSaveAsCommand
+    Inherits DelegateCommand
+
+    Public Sub New()
+        MyBase.New((AddressOf cmdExecute), (AddressOf cmdCanExecute))
+        With Me
+            .KeyGesture = New Input.KeyGesture(Input.Key.A, Input.ModifierKeys.Control, "Examinar disco [Ctrl+A]")
+            ' Gives the class that declares this constructor, so a derived instance still reports
+            ' this name.
+            .ComandoNombre = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
+            .ComandoDescripcion = "llama al método Save As del modelo. Recibe un objeto ModeloVista que contiene la referencia al modelo"
+        End With
+    End Sub
+
+    Private Overloads Sub cmdExecute(ByVal parameter As Object)
+    End Sub
+
+    Private Overloads ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
+
+        Get
+            Dim Cond_Ad_1 As Boolean
+
+            ' A null parameter disables the command before any validation result is built.
+            If parameter Is Nothing Then Return False
+
+            Dim VR_3 As New Controls.ValidationResult(False, "Error indefinido")
+            Cond_Ad_1 = VR_3.IsValid
+            Return Cond_Ad_1
+        End Get
+
+    End Property
+
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If Me._disposedValue Then Exit Sub
+
+        Me._disposedValue = True
+        If disposing Then
+        End If
+        MyBase.Dispose(True)
+    End Sub
+
+End Class
