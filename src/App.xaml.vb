@@ -3,7 +3,6 @@ Imports System.Reflection
 Imports System.Windows
 Imports System.Windows.Threading
 Imports Dll_Wpf_UC_Libreria_2020
-Imports Dll_Wpf_UC_Libreria_2020.Util
 Imports Dll_Wpf_UC_Libreria_2020.Util.Lanzar
 Imports Dll_Wpf_UC_Libreria_2020.Util.Log
 

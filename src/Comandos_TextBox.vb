@@ -17,7 +17,7 @@ Public Class TextBoxBorrarElContenidoCommand
         End With
     End Sub
 
-    Private Overloads Sub cmdExecute(ByVal parameter As Object)
+    Private Overloads Shared Sub cmdExecute(ByVal parameter As Object)
 
         ' Execute repeats the CanExecute checks because it can be called directly. Any other
         ' parameter type is ignored.
@@ -29,8 +29,7 @@ Public Class TextBoxBorrarElContenidoCommand
     End Sub
 
 
-    Private Overloads ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
-        Get
+    Private Overloads Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
             Dim condición_adicional_1 As Boolean = False
             ' Null, non-TextBox parameters and empty text all leave the command disabled.
             If parameter Is Nothing Then Return condición_adicional_1
@@ -42,9 +41,8 @@ Public Class TextBoxBorrarElContenidoCommand
                 condición_adicional_1 = True
             End If
             Return condición_adicional_1
-        End Get
 
-    End Property
+    End Function
 
     Protected Overrides Sub Dispose(disposing As Boolean)
         If Me._disposedValue Then Exit Sub
@@ -72,7 +70,7 @@ Public NotInheritable Class TextBoxCopiarTodoCommand
         End With
     End Sub
 
-    Private Overloads Sub cmdExecute(ByVal parameter As Object)
+    Private Overloads Shared Sub cmdExecute(ByVal parameter As Object)
 
         If parameter Is Nothing Then Return
         Dim objeto_a_manipular_textBox As TextBox = TryCast(parameter, TextBox)
@@ -97,8 +95,7 @@ Public NotInheritable Class TextBoxCopiarTodoCommand
     End Sub
 
 
-    Private Overloads ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
-        Get
+    Private Overloads Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
             Dim condición_adicional_1 As Boolean = False
             If parameter Is Nothing Then Return condición_adicional_1
 
@@ -109,9 +106,8 @@ Public NotInheritable Class TextBoxCopiarTodoCommand
                 condición_adicional_1 = True
             End If
             Return condición_adicional_1
-        End Get
 
-    End Property
+    End Function
 
     Protected Overrides Sub Dispose(disposing As Boolean)
         If Me._disposedValue Then Exit Sub
@@ -140,7 +136,7 @@ Public NotInheritable Class TextBoxLoadNombreFicheroCommand
         End With
     End Sub
 
-    Private Overloads Sub cmdExecute(ByVal parameter As Object)
+    Private Overloads Shared Sub cmdExecute(ByVal parameter As Object)
 
         If parameter Is Nothing Then Return
         Dim objeto_a_manipular_textBox As TextBox = TryCast(parameter, TextBox)
@@ -171,14 +167,12 @@ Public NotInheritable Class TextBoxLoadNombreFicheroCommand
     End Sub
 
 
-    Private Overloads ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
-        Get
+    Private Overloads Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
             ' Always enabled, even with no parameter. Execute ignores null and non-TextBox values.
             Dim condición_adicional_1 As Boolean = True
             Return condición_adicional_1
-        End Get
 
-    End Property
+    End Function
 
     Protected Overrides Sub Dispose(disposing As Boolean)
         If Me._disposedValue Then Exit Sub

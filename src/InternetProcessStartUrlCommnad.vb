@@ -18,7 +18,7 @@ Public Class InternetProcessStartUrlCommnad
         End With
     End Sub
 
-    Private Overloads Sub cmdExecute(ByVal parameter As Object)
+    Private Overloads Shared Sub cmdExecute(ByVal parameter As Object)
         ' Execute can be called without CanExecute, so null, non-string and blank values are
         ' screened again here.
         If parameter Is Nothing Then Return
@@ -28,9 +28,8 @@ Public Class InternetProcessStartUrlCommnad
         Process.Start(URL_A_ABRIR, Nothing)
     End Sub
 
-    Private Overloads ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
+    Private Overloads Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
 
-        Get
 
             If parameter Is Nothing Then Return False
 
@@ -41,9 +40,8 @@ Public Class InternetProcessStartUrlCommnad
             ' with an unescaped space, disables the command.
             If Not Uri.TryCreate(URL_A_COMPROBAR, UriKind.Absolute, URI_PEDIDA) Then Return False
             Return URI_PEDIDA.IsWellFormedOriginalString
-        End Get
 
-    End Property
+    End Function
 
     Protected Overrides Sub Dispose(disposing As Boolean)
         If Me._disposedValue Then Exit Sub

@@ -305,7 +305,7 @@ Public Class MainWindow
 
     Private Sub MenuMusicaAdele_Click(sender As Object, e As RoutedEventArgs)
         Try
-            Util.Lanzar.WpfLanzarLink.TryDobleClick("https://www.youtube.com/watch?v=fh3gQsNXMQU")
+            Dll_Wpf_UC_Libreria_2020.Util.Lanzar.WpfLanzarLink.TryDobleClick("https://www.youtube.com/watch?v=fh3gQsNXMQU")
         Catch ex As Exception
 
         End Try
@@ -448,10 +448,10 @@ Public Class MainWindow
         If String.IsNullOrWhiteSpace(ControlFicheroDeBusqueda.ZText) Then
             Exit Sub
         End If
-        ObjetoContenidoDirectorBusquedas.DatosDeBusqueda.NombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda = New Util.NomFic.NombreDeFichero2020(ControlFicheroDeBusqueda.ZText)
+        ObjetoContenidoDirectorBusquedas.DatosDeBusqueda.NombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda = New Dll_Wpf_UC_Libreria_2020.Util.NomFic.NombreDeFichero2020(ControlFicheroDeBusqueda.ZText)
     End Sub
 
-    Public ReadOnly Property ZNombreFicheroParaGrabarLaListaObtenida As Util.NomFic.NombreDeFichero2020
+    Public ReadOnly Property ZNombreFicheroParaGrabarLaListaObtenida As Dll_Wpf_UC_Libreria_2020.Util.NomFic.NombreDeFichero2020
         Get
             ' Precedence: the file name already held by DatosDeBusqueda, then the text in the file
             ' box, then a new empty name.
@@ -459,9 +459,9 @@ Public Class MainWindow
                 Return ObjetoContenidoDirectorBusquedas.DatosDeBusqueda.NombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda
             Else
                 If Not String.IsNullOrWhiteSpace(ControlFicheroDeBusqueda.ZText) Then
-                    Return New Util.NomFic.NombreDeFichero2020(ControlFicheroDeBusqueda.ZText)
+                    Return New Dll_Wpf_UC_Libreria_2020.Util.NomFic.NombreDeFichero2020(ControlFicheroDeBusqueda.ZText)
                 Else
-                    Return Util.NomFic.NombreDeFichero2020.CreateNew
+                    Return Dll_Wpf_UC_Libreria_2020.Util.NomFic.NombreDeFichero2020.CreateNew
                 End If
             End If
 

@@ -15,12 +15,11 @@ Public Class MenuArchivoSaveAsCommand
         End With
     End Sub
 
-    Private Overloads Sub cmdExecute(ByVal parameter As Object)
+    Private Overloads Shared Sub cmdExecute(ByVal parameter As Object)
     End Sub
 
-    Private Overloads ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
+    Private Overloads Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
 
-        Get
             Dim Cond_Ad_1 As Boolean
 
             ' A null parameter disables the command before any validation result is built.
@@ -29,9 +28,8 @@ Public Class MenuArchivoSaveAsCommand
             Dim VR_3 As New Controls.ValidationResult(False, "Error indefinido")
             Cond_Ad_1 = VR_3.IsValid
             Return Cond_Ad_1
-        End Get
 
-    End Property
+    End Function
 
     Protected Overrides Sub Dispose(disposing As Boolean)
         If Me._disposedValue Then Exit Sub

@@ -16,7 +16,7 @@ Public NotInheritable Class OpcionNoImplementadaCommand
         End With
     End Sub
 
-    Private Overloads Sub cmdExecute(ByVal parameter As Object)
+    Private Overloads Shared Sub cmdExecute(ByVal parameter As Object)
         ' No owner window is passed, and RightAlign right-aligns the message text.
         MessageBox.Show(messageBoxText:="Esta opción no está implementada",
                         caption:="Opción no implementada",
@@ -26,11 +26,9 @@ Public NotInheritable Class OpcionNoImplementadaCommand
                         options:=MessageBoxOptions.RightAlign)
     End Sub
 
-    Private Overloads ReadOnly Property cmdCanExecute(ByVal parameter As Object) As Boolean
-        Get
+    Private Overloads Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
             Return True
-        End Get
-    End Property
+    End Function
 
     Protected Overrides Sub Dispose(disposing As Boolean)
         If Me._disposedValue Then Exit Sub

@@ -20,7 +20,7 @@ Public Class WindowEleccionDeProcesoDialog
     'ATRIBUTOS
     Private campoDirectorioInicialString As String
 
-    Private campoNombreFicheroParaGrabarLaListaObtenida As Util.NomFic.NombreDeFichero2020
+    Private campoNombreFicheroParaGrabarLaListaObtenida As Dll_Wpf_UC_Libreria_2020.Util.NomFic.NombreDeFichero2020
 
     'ATRIBUTOS PROPERTY
 
@@ -32,7 +32,7 @@ Public Class WindowEleccionDeProcesoDialog
         End Get
     End Property
 
-    Public ReadOnly Property ZNombreFicheroParaGrabarLaListaObtenida As Util.NomFic.NombreDeFichero2020
+    Public ReadOnly Property ZNombreFicheroParaGrabarLaListaObtenida As Dll_Wpf_UC_Libreria_2020.Util.NomFic.NombreDeFichero2020
         Get
             Return campoNombreFicheroParaGrabarLaListaObtenida
         End Get
