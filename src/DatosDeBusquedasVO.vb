@@ -38,9 +38,9 @@ Public Class DatosDeBusquedasVO
     Public Property HaCambiadoNombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda As Boolean
     Private CampoNombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda As NombreDeFichero2020
     ''' <summary>
-    ''' Choosing a different file clears the loaded text and the directory before notifying, so the
-    ''' next search reloads from disk. Assigning the same file sets the flag back to False, so the
-    ''' flag reflects only the latest assignment.
+    ''' Choosing a different file clears the loaded text, the results and the directory before
+    ''' notifying, so the next search reloads from disk and searches again. Assigning the same file
+    ''' sets the flag back to False, so the flag reflects only the latest assignment.
     ''' </summary>
     Public Property NombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda As NombreDeFichero2020
         Get
@@ -57,6 +57,7 @@ Public Class DatosDeBusquedasVO
                 ' HaCambiadoTextoEnElQueSeRealizaLaBusqueda and raises its own notification before
                 ' the one for the file name.
                 Me.TextoEnElQueSeRealizaLaBusqueda = String.Empty
+                Me.ClearResultadosBusqueda()
                 Me.DirectorioInicialDeBusquedaString = String.Empty
 
 
