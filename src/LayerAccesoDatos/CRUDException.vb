@@ -52,7 +52,7 @@ Public Class CRUDException
     ''' <param name="innerException">Objeto 'Exception' que contiene el error.</param>
     Public Sub New(ByVal innerException As Exception)
 
-        MyBase.New(innerException.Message, innerException)
+        MyBase.New(innerException?.Message, innerException)
 
         If innerException Is Nothing Then
 
