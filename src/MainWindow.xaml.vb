@@ -126,7 +126,7 @@ Public Class MainWindow
                 End If
 
                 Ini.WriteValue(nombreDeSeccion, "Topmost", Topmost)
-                Ini.WriteValue(nombreDeSeccion, "WindowState", WindowState.ToString())
+                Ini.WriteValue(nombreDeSeccion, "WindowState", CInt(WindowState).ToString())
                 '-----------------------------------------------------------------------------------
                 Ini.WriteValue(nombreDeSeccion, "DatosDeBusquedaVOHaCambiadoLaPalabraQueSeBusca", ObjetoContenidoDirectorBusquedas.DatosDeBusqueda.HaCambiadoLaPalabraQueSeBusca)
                 Ini.WriteValue(nombreDeSeccion, "DatosDeBusquedaVOHaCambiadoNombreFichero", ObjetoContenidoDirectorBusquedas.DatosDeBusqueda.HaCambiadoNombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda)

@@ -96,7 +96,7 @@ Partial Public Class WindowAyudaAcercaDe
                     f.WriteValue(c, CLAVE_HEIGHT, Me.RestoreBounds.Height)
                 End If
                 f.WriteValue(c, CLAVE_TOP_MOST, Me.Topmost)
-                f.WriteValue(c, CLAVE_WINDOW_STATE, Me.WindowState.ToString())
+                f.WriteValue(c, CLAVE_WINDOW_STATE, CInt(Me.WindowState).ToString())
                 f.Flush()
             End Using
         Catch ex As Exception

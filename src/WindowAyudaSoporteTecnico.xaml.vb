@@ -123,7 +123,7 @@ Partial Public Class WindowAyudaSoporteTecnico
                     iniFile.WriteValue(nombreClaveINI, CLAVE_HEIGHT, Me.RestoreBounds.Height)
                 End If
                 iniFile.WriteValue(nombreClaveINI, CLAVE_TOP_MOST, Me.Topmost)
-                iniFile.WriteValue(nombreClaveINI, CLAVE_WINDOW_STATE, Me.WindowState.ToString)
+                iniFile.WriteValue(nombreClaveINI, CLAVE_WINDOW_STATE, CInt(Me.WindowState).ToString)
                 iniFile.Flush()
             End Using
         Catch ex As Exception

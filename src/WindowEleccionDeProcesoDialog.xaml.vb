@@ -137,7 +137,7 @@ Public Class WindowEleccionDeProcesoDialog
                         .WriteValue(locNombreDeClaseEnIni, "Height", Me.RestoreBounds.Height)
                     End If
                     .WriteValue(locNombreDeClaseEnIni, "Topmost", Me.Topmost)
-                    .WriteValue(locNombreDeClaseEnIni, "WindowState", Me.WindowState.ToString())
+                    .WriteValue(locNombreDeClaseEnIni, "WindowState", CInt(Me.WindowState).ToString())
 
                     ' IsChecked is nullable; Convert.ToBoolean turns Nothing into False.
                     .WriteValue(locNombreDeClaseEnIni, "RadioButtonUsandoProgramacionInterna", Convert.ToBoolean(Me.RadioButtonUsandoProgramacionInterna.IsChecked))

@@ -86,7 +86,7 @@ Public Class WindowGeneradorListadosConSistemaDialog
                 End If
                 'Si no hay WindowsState en el "ini" se obtendra el valor por "Normal"
                 Me.Topmost = MisDatosIni.GetBoolean(NombreSeccion, "Topmost", False)
-                'En el fichero INI se graba como string, . pero al leerlo lo convertimos en
+                'En el fichero INI se graba como número, y al leerlo lo convertimos en
                 'su estado original.
                 Me.WindowState = CType(MisDatosIni.GetInt32(NombreSeccion, "WindowState", 0), WindowState)
 
@@ -145,7 +145,7 @@ Public Class WindowGeneradorListadosConSistemaDialog
                 End If
 
                 MisDatosIni.WriteValue(NombreSeccion, "Topmost", Me.Topmost)
-                MisDatosIni.WriteValue(NombreSeccion, "WindowState", Me.WindowState.ToString)
+                MisDatosIni.WriteValue(NombreSeccion, "WindowState", CInt(Me.WindowState).ToString)
 
                 MisDatosIni.Flush()
 

@@ -111,7 +111,7 @@ Partial Public Class WindowMuestraFotoJalvavel
                     iniFile.WriteValue(nombreClaveINI, "Height", Me.RestoreBounds.Height)
                 End If
                 iniFile.WriteValue(nombreClaveINI, "Topmost", Me.Topmost)
-                iniFile.WriteValue(nombreClaveINI, "WindowState", Me.WindowState.ToString)
+                iniFile.WriteValue(nombreClaveINI, "WindowState", CInt(Me.WindowState).ToString)
                 iniFile.Flush()
             End Using
         Catch ex As Exception

@@ -197,7 +197,7 @@ Public Class WindowsEscojeDirectorioDialogAyudaContenidos
                 End If
 
                 zIniFile.WriteValue(zSectionIni, "Topmost", Me.Topmost)
-                zIniFile.WriteValue(zSectionIni, "WindowState", Me.WindowState.ToString)
+                zIniFile.WriteValue(zSectionIni, "WindowState", CInt(Me.WindowState).ToString)
 
                 zIniFile.WriteValue(zSectionIni, "sliderFontSize", sliderFontSize.Value)
 
