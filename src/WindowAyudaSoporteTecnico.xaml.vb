@@ -163,9 +163,11 @@ Partial Public Class WindowAyudaSoporteTecnico
     End Sub
 
     Private Sub Window_MouseDown(sender As Object, e As MouseButtonEventArgs)
-        ' Pressing on any free part of the window drags it, because the window handles MouseDown
-        ' itself.
-        Me.DragMove()
+        ' Pressing on any free part of the window with the left button drags it, because the
+        ' window handles MouseDown itself; DragMove throws for any other button.
+        If e.ChangedButton = MouseButton.Left Then
+            Me.DragMove()
+        End If
     End Sub
     Private Sub Window_MouseRightButtonDown(sender As Object, e As Input.MouseButtonEventArgs)
         ' A right click anywhere closes the window and saves its settings like any other close.

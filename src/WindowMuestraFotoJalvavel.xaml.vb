@@ -149,7 +149,10 @@ Partial Public Class WindowMuestraFotoJalvavel
     End Sub
 
     Private Sub Window_MouseDown(sender As Object, e As MouseButtonEventArgs)
-        Me.DragMove()
+        ' DragMove needs the left button held, so other buttons are filtered out here.
+        If e.ChangedButton = MouseButton.Left Then
+            Me.DragMove()
+        End If
         ' Handled stops the press from bubbling on once the drag starts.
         e.Handled = True
     End Sub
