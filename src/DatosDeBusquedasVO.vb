@@ -182,7 +182,7 @@ Public Class DatosDeBusquedasVO
 #End Region
 
 #Region "palabras buscadas"
-    Protected CampoObjetoContenidoListaPalabrasBuscadas As List(Of UnaPalabraBuscada)
+    Protected CampoObjetoContenidoListaPalabrasBuscadas As New List(Of UnaPalabraBuscada)
     Public ReadOnly Property ListaPalabrasBuscadas As List(Of UnaPalabraBuscada)
         Get
             Return CampoObjetoContenidoListaPalabrasBuscadas

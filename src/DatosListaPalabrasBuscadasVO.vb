@@ -19,7 +19,7 @@ Public Class DatosListaPalabrasBuscadasVO
     ''' </summary>
     Protected Sub New()
         ' Only the list is created here. DatosDeBusqueda stays Nothing until it is assigned, and
-        ' IsEmpty needs it set.
+        ' IsEmpty counts that as empty.
         CampoObjetoContenidoListaPalabrasBuscadas = New List(Of UnaPalabraBuscada)
     End Sub
 #End Region
@@ -39,6 +39,7 @@ Public Class DatosListaPalabrasBuscadasVO
     Public Sub New(ByRef paramDatosDeBusqueda As DatosDeBusquedasVO)
         '' Primeramente inicializamos nuestra clase DatosDeBusquedasVO
         DatosDeBusqueda = paramDatosDeBusqueda
+        CampoObjetoContenidoListaPalabrasBuscadas = New List(Of UnaPalabraBuscada)
     End Sub
 
     ''' <summary>
@@ -96,8 +97,7 @@ Public Class DatosListaPalabrasBuscadasVO
             ' Items whose IsEmpty is True are rejected, so the list only grows with filled pairs.
             Throw New ArgumentException(" la pareja de palabra buscada, numero de repeticiones esta [Empty]")
         End If
-        ' The list exists after the parameterless constructor or Reset. After the constructor that
-        ' takes DatosDeBusquedasVO it stays Nothing until Reset, so this call fails.
+        ' The list exists after either constructor or Reset; only Dispose leaves it Nothing.
         CampoObjetoContenidoListaPalabrasBuscadas.Add(paramNuevaPalabraBuscada)
     End Sub
 
@@ -125,10 +125,10 @@ Public Class DatosListaPalabrasBuscadasVO
     ''' Evaluacion si el objeto esta con todos sus valores nulos
     ''' </summary>
     Public Function IsEmpty() As Boolean
-        ' Count is only reached when the list is not Nothing, because OrElse stops as soon as the
-        ' first part is True.
-        If Not (Not Me.DatosDeBusqueda.IsEmpty AndAlso Not Me.CampoObjetoContenidoListaPalabrasBuscadas Is Nothing) _
-            OrElse Me.CampoObjetoContenidoListaPalabrasBuscadas.Count > 0 Then
+        ' Count is only reached when the data and the list are not Nothing, because OrElse stops
+        ' as soon as one part is True.
+        If Me.DatosDeBusqueda Is Nothing OrElse Not (Not Me.DatosDeBusqueda.IsEmpty AndAlso Not Me.CampoObjetoContenidoListaPalabrasBuscadas Is Nothing) _
+            OrElse Me.CampoObjetoContenidoListaPalabrasBuscadas.Count = 0 Then
             Return True
         End If
         Return False

@@ -105,7 +105,7 @@ Public Class ListaPalabrasBuscadasInforme
 
         Dim valorDeSalida As Boolean
 
-        valorDeSalida = Me.CampoPalabrasBuscadasLista.IsEmpty
+        valorDeSalida = Not Me.CampoPalabrasBuscadasLista.IsEmpty
 
         ' The event is raised only when the returned value changes from the previous call.
         If Not Object.Equals(campoCanExecuteAnterior, valorDeSalida) Then

@@ -61,4 +61,26 @@ Public Class DatosDeBusquedasVOTests
         Assert.True(datos.IsEmpty())
     End Sub
 
+    <Fact>
+    Public Sub AddUnaPalabraBuscada_GuardaLaPareja_YRechazaLaVacia()
+        Dim datos = DatosDeBusquedasVO.CreateNew()
+        datos.AddUnaPalabraBuscada(New UnaPalabraBuscada("Tosos", 2))
+        Assert.Equal("Tosos", Assert.Single(datos.ListaPalabrasBuscadas).PalabraBuscada)
+        Assert.Throws(Of ArgumentException)(Sub() datos.AddUnaPalabraBuscada(UnaPalabraBuscada.Empty()))
+    End Sub
+
+    <Fact>
+    Public Sub ListaPalabrasBuscadas_VaciaSinDatosOSinPalabras_YSoloConAmbasSeInforma()
+        Assert.True(DatosListaPalabrasBuscadasVO.CreateNew().IsEmpty())
+
+        Dim lista As New DatosListaPalabrasBuscadasVO(DatosCompletos())
+        Dim informe As New ListaPalabrasBuscadasInforme(lista)
+        Assert.True(lista.IsEmpty())
+        Assert.False(informe.CanExecute())
+
+        lista.Add(New UnaPalabraBuscada("Tosos", 1))
+        Assert.False(lista.IsEmpty())
+        Assert.True(informe.CanExecute())
+    End Sub
+
 End Class
