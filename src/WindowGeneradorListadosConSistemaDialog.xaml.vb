@@ -517,8 +517,8 @@ Public Class WindowGeneradorListadosConSistemaDialog
         'Y GENERE EL FICHERO CON LOS DATOS DE DIRECTORIO A EXPLORAR
         'Crearemos un fichero de texto (.bat) un fichero "borrable"
         Using EjecutarFichero As New FileSaveTxtCqs2021(NombreDeFicheroBat.NombreFicheroFileInfo)
-            'La codificacion será "silenciosa" para poder leer par generar el listado
-            EjecutarFichero.Codificacion = System.Text.Encoding.ASCII
+            'La codificacion es la OEM de la consola, la que lee cmd, para no perder las tildes ni la ñ
+            EjecutarFichero.Codificacion = System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.OEMCodePage)
             EjecutarFichero.TextoQueSeGrabaEnDisco = proceso
 
             EjecutarFichero.ExecuteTrabajo()
