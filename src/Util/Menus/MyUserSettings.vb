@@ -79,14 +79,14 @@ Public Class MyUserSettings
     End Property
 
     <UserScopedSetting>
-    <DefaultSettingValue("System.Windows.Media.Colors")>
+    <DefaultSettingValue("White")>
     <SettingsDescription("Valor de la propiedad [Background] del formulario ")>
-    Property WindowBackgroundColor() As System.Windows.Media.Colors
+    Property WindowBackgroundColor() As System.Windows.Media.Color
         Get
-            Return CType(Me("WindowBackgroundColor"), System.Windows.Media.Colors)
+            Return CType(Me("WindowBackgroundColor"), System.Windows.Media.Color)
         End Get
 
-        Set(ByVal value As System.Windows.Media.Colors)
+        Set(ByVal value As System.Windows.Media.Color)
             Me("WindowBackgroundColor") = value
         End Set
     End Property
