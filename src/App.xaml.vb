@@ -78,7 +78,7 @@ Partial Public Class Application
 			Dim queTextoLog As String
 			Using miTEXTO = New IO.StringWriter()
 				miTEXTO.WriteLine("Función AuxWriteSimpleLogLocalizarLLamador(paramRutaCompletaClaseLlamadora")
-				miTEXTO.WriteLine("{0-30] - [{1}] ", "Valor Ruta Completa Clase Llamadora   ", paramRutaCompletaClaseLlamadora)
+				miTEXTO.WriteLine("{0,-30} - [{1}] ", "Valor Ruta Completa Clase Llamadora   ", paramRutaCompletaClaseLlamadora)
 				miTEXTO.WriteLine("---")
 				miTEXTO.WriteLine("Función Auxiliar")
 				miTEXTO.WriteLine("Extrae de la ruta completa el nombre de la clase que origina el mensaje log")

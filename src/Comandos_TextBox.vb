@@ -89,9 +89,9 @@ Public NotInheritable Class TextBoxCopiarTodoCommand
         objeto_a_manipular_textBox.Copy()
 
         'Situar el cursor donde estaba puesto
+        objeto_a_manipular_textBox.CaretIndex = posic_caret_actual
         objeto_a_manipular_textBox.SelectionStart = posic_actual
         objeto_a_manipular_textBox.SelectionLength = elem_selec_actuales
-        objeto_a_manipular_textBox.CaretIndex = posic_caret_actual
     End Sub
 
 

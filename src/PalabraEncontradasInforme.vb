@@ -318,7 +318,8 @@ Public Class PalabraEncontradasInforme
             If paramQuienMeLLama Then
                 If Me.DatosDeBusqueda IsNot Nothing Then
                     Me.DatosDeBusqueda.Dispose()
-                    Me.DatosDeBusqueda = Nothing
+                    ' The field itself, as the setter ignores Nothing.
+                    Me.campoDatosDeBusqueda = Nothing
                 End If
 
             End If

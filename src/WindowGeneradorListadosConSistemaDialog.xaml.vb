@@ -197,6 +197,7 @@ Public Class WindowGeneradorListadosConSistemaDialog
         Set(value As NombreDeFichero2020)
             If value Is Nothing Then
                 Me.ControlTextBoxNombreFinalFicheroGenerado.ZText = String.Empty
+                campoNombreFicheroParaGrabarLaListaObtenida = Nothing
             Else
                 Me.ControlTextBoxNombreFinalFicheroGenerado.ZText = value.NombreCompletoFicheroString
                 'Completo

@@ -64,9 +64,9 @@ Public Class GetVersionInfo
         '' Fecha de instalación, lo mejor que puedo aproximar, es la fecha de creación del fichero ejecutable
         campoFecha = DateTime.Now
         ' If the file is missing, the fallback is the local current time. An existing file gives
-        ' its creation time in UTC.
+        ' its creation time, also in local time.
         If IO.File.Exists(campoFichero.FullName) Then
-            campoFecha = IO.File.GetCreationTimeUtc(campoFichero.FullName)
+            campoFecha = IO.File.GetCreationTime(campoFichero.FullName)
         End If
         ' For example, 4 Aug 2021 08:02 gives "Instalada: 2021/08/04 T 08:02 ", with a trailing
         ' space.
