@@ -30,17 +30,13 @@ Public Class TextBoxBorrarElContenidoCommand
 
 
     Private Overloads Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
-            Dim condición_adicional_1 As Boolean = False
             ' Null, non-TextBox parameters and empty text all leave the command disabled.
-            If parameter Is Nothing Then Return condición_adicional_1
+            If parameter Is Nothing Then Return False
 
             Dim objeto_a_manipular_textBox As TextBox = TryCast(parameter, TextBox)
-            If objeto_a_manipular_textBox Is Nothing Then Return condición_adicional_1
+            If objeto_a_manipular_textBox Is Nothing Then Return False
 
-            If objeto_a_manipular_textBox.Text.Length > 0 Then
-                condición_adicional_1 = True
-            End If
-            Return condición_adicional_1
+            Return objeto_a_manipular_textBox.Text.Length > 0
 
     End Function
 
@@ -96,16 +92,12 @@ Public NotInheritable Class TextBoxCopiarTodoCommand
 
 
     Private Overloads Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
-            Dim condición_adicional_1 As Boolean = False
-            If parameter Is Nothing Then Return condición_adicional_1
+            If parameter Is Nothing Then Return False
 
             Dim objeto_a_manipular_textBox As TextBox = TryCast(parameter, TextBox)
-            If objeto_a_manipular_textBox Is Nothing Then Return condición_adicional_1
+            If objeto_a_manipular_textBox Is Nothing Then Return False
 
-            If objeto_a_manipular_textBox.Text.Length > 0 Then
-                condición_adicional_1 = True
-            End If
-            Return condición_adicional_1
+            Return objeto_a_manipular_textBox.Text.Length > 0
 
     End Function
 
@@ -142,9 +134,9 @@ Public NotInheritable Class TextBoxLoadNombreFicheroCommand
         Dim objeto_a_manipular_textBox As TextBox = TryCast(parameter, TextBox)
         If objeto_a_manipular_textBox Is Nothing Then Return
 
-        Dim dlgfolderopen As Microsoft.Win32.OpenFileDialog
-        dlgfolderopen = New Microsoft.Win32.OpenFileDialog
-        With dlgfolderopen
+        Dim dlgAbrirFichero As Microsoft.Win32.OpenFileDialog
+        dlgAbrirFichero = New Microsoft.Win32.OpenFileDialog
+        With dlgAbrirFichero
             .Title = "Abrir archivo ..."
             ' The current text seeds the dialog so it opens at the file already chosen. Empty text
             ' leaves the dialog at its default.
@@ -158,19 +150,18 @@ Public NotInheritable Class TextBoxLoadNombreFicheroCommand
             .ValidateNames = True
         End With
 
-        Dim DLG_FOLDER_ROR = dlgfolderopen.ShowDialog()
+        Dim resultadoDelDialogo = dlgAbrirFichero.ShowDialog()
         ' ShowDialog returns Nullable(Of Boolean). Only True replaces the text, so Cancel or
         ' closing the dialog leaves it unchanged.
-        If DLG_FOLDER_ROR = True Then
-            objeto_a_manipular_textBox.Text = dlgfolderopen.FileName
+        If resultadoDelDialogo = True Then
+            objeto_a_manipular_textBox.Text = dlgAbrirFichero.FileName
         End If
     End Sub
 
 
     Private Overloads Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
             ' Always enabled, even with no parameter. Execute ignores null and non-TextBox values.
-            Dim condición_adicional_1 As Boolean = True
-            Return condición_adicional_1
+            Return True
 
     End Function
 

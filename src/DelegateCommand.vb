@@ -63,7 +63,6 @@ Public Class DelegateCommand
 
     Public Function CanExecute(parameter As Object) As Boolean _
     Implements ICommand.CanExecute
-        CanExecute = False
         ' No predicate means always enabled.
         If _canExecuteAction Is Nothing Then Return True
 
@@ -83,13 +82,13 @@ Public Class DelegateCommand
         Try
             OnExecuteStart(parameter)
             _executeAction(parameter)
-        Catch exeption As Exception
+        Catch excepcion As Exception
             ' Only one level is unwrapped, so a wrapper such as TargetInvocationException reports
             ' its cause rather than itself.
-            If exeption.InnerException Is Nothing Then
-                ex = exeption
+            If excepcion.InnerException Is Nothing Then
+                ex = excepcion
             Else
-                ex = exeption.InnerException
+                ex = excepcion.InnerException
             End If
         Finally
             ' Raised in Finally so listeners always get Completed, with ex Nothing on success.

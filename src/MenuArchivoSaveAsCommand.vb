@@ -20,14 +20,10 @@ Public Class MenuArchivoSaveAsCommand
 
     Private Overloads Shared Function cmdCanExecute(ByVal parameter As Object) As Boolean
 
-            Dim Cond_Ad_1 As Boolean
-
             ' A null parameter disables the command before any validation result is built.
             If parameter Is Nothing Then Return False
 
-            Dim VR_3 As New Controls.ValidationResult(False, "Error indefinido")
-            Cond_Ad_1 = VR_3.IsValid
-            Return Cond_Ad_1
+            Return New Controls.ValidationResult(False, "Error indefinido").IsValid
 
     End Function
 
