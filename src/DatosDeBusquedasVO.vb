@@ -141,16 +141,16 @@ Public Class DatosDeBusquedasVO
     ''' </summary>
     Public ReadOnly Property PalabraQueSeBuscaNumeroItemsEncontrados As Integer
         Get
-            Dim resultTantoPorUno As Integer = 0
+            Dim resultNumeroDeLineas As Integer = 0
 
             ' A result that is empty or only whitespace counts as 0.
             If String.IsNullOrWhiteSpace(campoTextoConElResultadoDeLaBusqueda) Then
             Else
-                Dim partoTexto As String = Me.TextoConElResultadoDeLaBusqueda.Replace(Environment.NewLine, "ÇÇÇ")
-                resultTantoPorUno = partoTexto.Length - Me.TextoConElResultadoDeLaBusqueda.Length
+                Dim textoConSaltosSustituidos As String = Me.TextoConElResultadoDeLaBusqueda.Replace(Environment.NewLine, "ÇÇÇ")
+                resultNumeroDeLineas = textoConSaltosSustituidos.Length - Me.TextoConElResultadoDeLaBusqueda.Length
             End If
 
-            Return resultTantoPorUno
+            Return resultNumeroDeLineas
         End Get
     End Property
     ''' <summary>

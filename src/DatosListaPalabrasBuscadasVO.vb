@@ -1,4 +1,3 @@
-Imports Dll_Wpf_UC_Libreria_2020.Util.Interfaces
 ''' <summary>
 ''' Objeto para contener el objeto de estado del formulario en la vista; 
 ''' Objetos de estado del formulario en la vista, contenidos en este objeto
@@ -153,9 +152,7 @@ Public Class DatosListaPalabrasBuscadasVO
             If paramQuienMeLLama Then
 
                 If Me.DatosDeBusqueda IsNot Nothing Then
-                    ' The cast throws InvalidCastException if the stored object does not derive
-                    ' from ImplementacionINotifyPropertyChanged.
-                    CType(Me.DatosDeBusqueda, ImplementacionINotifyPropertyChanged).Dispose()
+                    Me.DatosDeBusqueda.Dispose()
                     Me.DatosDeBusqueda = Nothing
                 End If
 

@@ -38,8 +38,8 @@ Public Class DirectorDeBusquedas
 
             ' When the file changes, the tally for the previous file is reported first and only
             ' then cleared. Reversing the order would report an empty list.
-            Dim miLn As New ListaPalabrasBuscadasInforme(DatosPalabrasBuscadasLista)
-            miLn.ExecuteTrabajo()
+            Dim miInformePalabrasBuscadas As New ListaPalabrasBuscadasInforme(DatosPalabrasBuscadasLista)
+            miInformePalabrasBuscadas.ExecuteTrabajo()
             DatosPalabrasBuscadasLista.ListaPalabrasBuscadas.Clear()
 
         Else
@@ -116,30 +116,30 @@ Public Class DirectorDeBusquedas
             Throw New ArgumentException("Los datos de búsqueda no son validos")
         End If
 
-        Dim refDiBu As DatosDeBusquedasVO = Me.DatosDeBusqueda
-        If refDiBu.ExisteLaPalabraQueSeBusca Then
+        Dim refDatosDeBusqueda As DatosDeBusquedasVO = Me.DatosDeBusqueda
+        If refDatosDeBusqueda.ExisteLaPalabraQueSeBusca Then
             'continuo
         Else
             Throw New ArgumentException("No existe la palabra a buscar")
         End If
 
         'si ha cambiado el campo donde se va a hacer la busqueda, hay que cambiarlo
-        If refDiBu.HaCambiadoTextoEnElQueSeRealizaLaBusqueda OrElse refDiBu.HaCambiadoNombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda OrElse Not refDiBu.ExisteElTextoEnElQueSeRealizaLaBusqueda Then
-            Using miciCargarTxt As New FileLoadTxtCqs2021(refDiBu.NombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda.NombreFicheroFileInfo)
-                miciCargarTxt.ExecuteTrabajo()
-                refDiBu.TextoEnElQueSeRealizaLaBusqueda = miciCargarTxt.TextoLeidoDelDisco
+        If refDatosDeBusqueda.HaCambiadoTextoEnElQueSeRealizaLaBusqueda OrElse refDatosDeBusqueda.HaCambiadoNombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda OrElse Not refDatosDeBusqueda.ExisteElTextoEnElQueSeRealizaLaBusqueda Then
+            Using miCargarTxt As New FileLoadTxtCqs2021(refDatosDeBusqueda.NombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda.NombreFicheroFileInfo)
+                miCargarTxt.ExecuteTrabajo()
+                refDatosDeBusqueda.TextoEnElQueSeRealizaLaBusqueda = miCargarTxt.TextoLeidoDelDisco
             End Using
 
-            refDiBu.HaCambiadoNombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda = False
+            refDatosDeBusqueda.HaCambiadoNombreDeFicheroDeLalistaEnLaQueSeRealizaLaBusqueda = False
         End If
 
 
         ' Reruns the search only when the word changed or there are no matches yet. Otherwise the
         ' previous matches are reused.
-        If refDiBu.HaCambiadoLaPalabraQueSeBusca Then
+        If refDatosDeBusqueda.HaCambiadoLaPalabraQueSeBusca Then
             AuxiliarRealizarBusqueda()
         Else
-            If refDiBu.ExisteTextoConElResultadoDeLaBusqueda = False Then
+            If refDatosDeBusqueda.ExisteTextoConElResultadoDeLaBusqueda = False Then
                 AuxiliarRealizarBusqueda()
             End If
 
@@ -150,7 +150,7 @@ Public Class DirectorDeBusquedas
         ' si no hay resultados de busqueda, no se muestra nada...
         Dim textoAMostarEnElInforme As String
 
-        Using miInformeDondeSeEncuentranLaPalabra As New PalabraEncontradasInforme(refDiBu)
+        Using miInformeDondeSeEncuentranLaPalabra As New PalabraEncontradasInforme(refDatosDeBusqueda)
 
             miInformeDondeSeEncuentranLaPalabra.ExecuteTrabajo()
             textoAMostarEnElInforme = miInformeDondeSeEncuentranLaPalabra.ListadoGenerado
@@ -164,8 +164,8 @@ Public Class DirectorDeBusquedas
         Me.DatosPalabrasBuscadasLista.DatosDeBusqueda = Me.DatosDeBusqueda
         ' One entry is passed to Add on every call, including calls that reuse earlier results.
         ' The count is the number of matching lines.
-        Dim uffNumItemsEncontrados As New UnaPalabraBuscada(Me.DatosDeBusqueda.PalabraQueSeBusca, Me.DatosDeBusqueda.PalabraQueSeBuscaNumeroItemsEncontrados)
-        Me.DatosPalabrasBuscadasLista.Add(uffNumItemsEncontrados)
+        Dim miPalabraBuscada As New UnaPalabraBuscada(Me.DatosDeBusqueda.PalabraQueSeBusca, Me.DatosDeBusqueda.PalabraQueSeBuscaNumeroItemsEncontrados)
+        Me.DatosPalabrasBuscadasLista.Add(miPalabraBuscada)
 
 
     End Sub
@@ -183,20 +183,20 @@ Public Class DirectorDeBusquedas
             ' Both the word and each line are upper-cased with the current culture, which makes
             ' the match ignore case.
             Dim miPalabraAbuscarMayu As String = Me.DatosDeBusqueda.PalabraQueSeBusca.ToUpper
-            Dim itEncumerable = miLecturaLineas.GetEnumeratorOfString
+            Dim itEnumerable = miLecturaLineas.GetEnumeratorOfString
 
             ' para evitar la suma de cadenas
-            Dim unaLiine As String = String.Empty
+            Dim unaLinea As String = String.Empty
             Dim unaLineaMayu As String = String.Empty
 
 
-            While itEncumerable.MoveNext
-                unaLiine = itEncumerable.Current
-                unaLineaMayu = unaLiine.ToUpper
+            While itEnumerable.MoveNext
+                unaLinea = itEnumerable.Current
+                unaLineaMayu = unaLinea.ToUpper
 
                 If unaLineaMayu.Contains(miPalabraAbuscarMayu) Then
                     ' encontrado
-                    Me.DatosDeBusqueda.AddUnResultadoDeLaBusqueda(unaLiine)
+                    Me.DatosDeBusqueda.AddUnResultadoDeLaBusqueda(unaLinea)
                 Else
                     ' no hago nada
                 End If
@@ -239,8 +239,8 @@ Public Class DirectorDeBusquedas
             ' The tally is reported before the data it refers to is disposed.
             If paramQuienMeLLama Then
                 'libero recursos manejados / managed aqui
-                Dim miLn As New ListaPalabrasBuscadasInforme(DatosPalabrasBuscadasLista)
-                miLn.ExecuteTrabajo()
+                Dim miInformePalabrasBuscadas As New ListaPalabrasBuscadasInforme(DatosPalabrasBuscadasLista)
+                miInformePalabrasBuscadas.ExecuteTrabajo()
                 'si los campos de esta clase son "dueños" de ellos,
                 'pueden considerarse miembros de mi propiedad.
                 'hay que liberarlos

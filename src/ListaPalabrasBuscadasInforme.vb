@@ -79,8 +79,8 @@ Public Class ListaPalabrasBuscadasInforme
             If Me.CampoPalabrasBuscadasLista.ListaPalabrasBuscadas.Count = 0 Then
                 stringWriteInstance.WriteLine("No existe ninguna palabra")
             Else
-                For Each unaPalbraBuscada In Me.CampoPalabrasBuscadasLista.ListaPalabrasBuscadas
-                    stringWriteInstance.WriteLine("    | {0,-20} | {1,8} |", unaPalbraBuscada.PalabraBuscada, unaPalbraBuscada.ItremsEncontrados)
+                For Each miPalabraBuscada In Me.CampoPalabrasBuscadasLista.ListaPalabrasBuscadas
+                    stringWriteInstance.WriteLine("    | {0,-20} | {1,8} |", miPalabraBuscada.PalabraBuscada, miPalabraBuscada.ItemsEncontrados)
                 Next
             End If
 

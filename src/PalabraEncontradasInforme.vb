@@ -53,8 +53,7 @@ Public Class PalabraEncontradasInforme
     Public Shared Function Create(paramDatosDeBusqueda As DatosDeBusquedasVO) As PalabraEncontradasInforme
         ' A Nothing argument keeps the empty data set by the protected constructor, because the
         ' setter ignores Nothing.
-        Dim retorno = New PalabraEncontradasInforme With {.DatosDeBusqueda = paramDatosDeBusqueda}
-        Return retorno
+        Return New PalabraEncontradasInforme With {.DatosDeBusqueda = paramDatosDeBusqueda}
     End Function
 
     ''' <summary>

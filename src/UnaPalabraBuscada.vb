@@ -7,7 +7,7 @@ Imports System.IO
 Public Class UnaPalabraBuscada
     Implements IDisposable
     Public Property PalabraBuscada As String
-    Public Property ItremsEncontrados As Long
+    Public Property ItemsEncontrados As Long
 
     Private campoDisposedValue As Boolean
 
@@ -22,19 +22,18 @@ Public Class UnaPalabraBuscada
         Return New UnaPalabraBuscada
     End Function
 
-    Public Shared Function Create(paramPalabrasBuscada As String, paramItremsEncontrados As Long) As UnaPalabraBuscada
-        Dim retorno = New UnaPalabraBuscada With {.PalabraBuscada = paramPalabrasBuscada, .ItremsEncontrados = paramItremsEncontrados}
-        Return retorno
+    Public Shared Function Create(paramPalabrasBuscada As String, paramItemsEncontrados As Long) As UnaPalabraBuscada
+        Return New UnaPalabraBuscada With {.PalabraBuscada = paramPalabrasBuscada, .ItemsEncontrados = paramItemsEncontrados}
     End Function
 
-    Public Sub New(paramPalabrasBuscada As String, paramItremsEncontrados As Long)
+    Public Sub New(paramPalabrasBuscada As String, paramItemsEncontrados As Long)
         Me.PalabraBuscada = paramPalabrasBuscada
-        Me.ItremsEncontrados = paramItremsEncontrados
+        Me.ItemsEncontrados = paramItemsEncontrados
     End Sub
 
     Public Sub Reset()
         Me.PalabraBuscada = String.Empty
-        Me.ItremsEncontrados = 0
+        Me.ItemsEncontrados = 0
     End Sub
 
     Public Shared Function Empty() As UnaPalabraBuscada
@@ -51,7 +50,7 @@ Public Class UnaPalabraBuscada
     Public Overrides Function ToString() As String
         ' Widths are 15 and 6 characters; longer values are not cut. The current culture is used
         ' for formatting.
-        Return String.Format("[{0,-15}] --> [{1, 6}]", Me.PalabraBuscada, Me.ItremsEncontrados)
+        Return String.Format("[{0,-15}] --> [{1, 6}]", Me.PalabraBuscada, Me.ItemsEncontrados)
     End Function
 
 #Disable Warning IDE1006 ' Estilos de nombres: Los elementos de definición empezar con mayúsculas
@@ -59,7 +58,7 @@ Public Class UnaPalabraBuscada
 #Enable Warning IDE1006 ' Estilos de nombres: Los elementos de definición empezar con mayúsculas
         Using stringWriteInstance As New StringWriter(CultureInfo.CurrentCulture)
             stringWriteInstance.Write("- Palabra que se busca.....: [{0,-20}]  ", PalabraBuscada)
-            stringWriteInstance.Write("- Núm. Items encontrados ..: [{0,6}]  ", ItremsEncontrados)
+            stringWriteInstance.Write("- Núm. Items encontrados ..: [{0,6}]  ", ItemsEncontrados)
             stringWriteInstance.Flush()
             Return stringWriteInstance.ToString()
         End Using
@@ -81,7 +80,7 @@ Public Class UnaPalabraBuscada
             End If
 
             Me.PalabraBuscada = Nothing
-            Me.ItremsEncontrados = 0
+            Me.ItemsEncontrados = 0
         End If
     End Sub
 
