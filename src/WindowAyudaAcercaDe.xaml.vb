@@ -15,7 +15,7 @@ Partial Public Class WindowAyudaAcercaDe
     Private Const CLAVE_WINDOW_STATE As String = "WindowState"
 
 
-    Private Sub MainWindow_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
+    Private Sub Window_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
         ' Initialized runs before the window is shown, so the restored geometry is applied before
         ' it first appears.
         Call InicializacionCamposFormulario()
@@ -23,7 +23,7 @@ Partial Public Class WindowAyudaAcercaDe
     End Sub
 
 
-    Private Sub MainWindow_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub Window_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Call GuardarDatosVentanaEnIni()
     End Sub
 

@@ -15,7 +15,7 @@ Class WindowAyudaEsperaUnMomento
     Private Const CLAVE_WINDOW_STATE As String = "WindowState"
     '---
 
-    Private Sub MainWindow_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
+    Private Sub Window_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
         ' Runs on Initialized, before the window is shown, so the restored size and state apply
         ' before the first layout.
         InicializacionCamposFormulario()
@@ -24,7 +24,7 @@ Class WindowAyudaEsperaUnMomento
         LeerDatosVentanaDeIni()
     End Sub
 
-    Private Sub MainWindow_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub Window_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         '---
         GuardarDatosVentanaEnIni()
     End Sub

@@ -5,7 +5,7 @@ Imports Dll_Wpf_UC_Libreria_2020.Util.Ensamblado
 ''' </summary>
 Public Class WindowAyudaLicencia
 
-    Private Sub MainWindow_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
+    Private Sub Window_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
         Me.textBoxCopyRight.Text = New WrapperLecturaFicheroAssemblyInfo().AssemblyCopyright
     End Sub
 

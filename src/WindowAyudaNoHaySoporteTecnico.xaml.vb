@@ -25,7 +25,7 @@ Public Class WindowAyudaNoHaySoporteTecnico
     ''' Runs before the window is shown, so INI values replace the 450 by 300 XAML size without a
     ''' visible jump. An exception here stops the window being created.
     ''' </summary>
-    Private Sub MainWindow_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
+    Private Sub Window_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
         'Comprobaciones previas.
 
         InicializacionCamposFormulario()
@@ -38,7 +38,7 @@ Public Class WindowAyudaNoHaySoporteTecnico
     ''' Every close path ends here, so the INI is written on each close. An exception here
     ''' propagates out of Close.
     ''' </summary>
-    Private Sub MainWindow_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub Window_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Call GuardarDatosVentanaEnIni()
     End Sub
     Private Sub InicializacionCamposFormulario()

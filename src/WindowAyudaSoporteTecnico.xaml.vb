@@ -24,7 +24,7 @@ Partial Public Class WindowAyudaSoporteTecnico
     ''' Runs inside InitializeComponent, before the window is shown, so the restored position, size
     ''' and state apply from the first layout.
     ''' </summary>
-    Private Sub MainWindow_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
+    Private Sub Window_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
         InicializacionCamposFormulario()
         LeerDatosVentanaDeIni()
     End Sub
@@ -33,7 +33,7 @@ Partial Public Class WindowAyudaSoporteTecnico
     ''' Every close path (the close button, the Close command and a right click) ends here, so the
     ''' settings are saved on each close.
     ''' </summary>
-    Private Sub MainWindow_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub Window_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         GuardarDatosVentanaEnIni()
     End Sub
 

@@ -42,13 +42,13 @@ Public Class WindowEleccionDeProcesoDialog
     'METODOS
     ' _______________________________________________________________
 
-    Private Sub MainWindow_Initialized(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Initialized
+    Private Sub Window_Initialized(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Initialized
         ' Initialized fires after the XAML is loaded, so the radio buttons exist and the size is
         ' applied before the first layout.
         LeerDatosVentanaDeIni()
     End Sub
 
-    Private Sub MainWindow_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
+    Private Sub Window_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
         ' Closing runs for Accept, Cancel and the title-bar close alike, so the state is saved on
         ' every exit.
         GuardarDatosVentanaEnIni()

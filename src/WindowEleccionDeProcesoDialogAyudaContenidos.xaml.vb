@@ -32,7 +32,7 @@ Public Class WindowEleccionDeProcesoDialogAyudaContenidos
         AccionCerrarVentana()
     End Sub
 
-    Private Sub MainWindow_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
+    Private Sub Window_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
         InicializacionCamposFormulario()
         '----------------------------------
         LeerDatosVentanaDeIni()
@@ -41,7 +41,7 @@ Public Class WindowEleccionDeProcesoDialogAyudaContenidos
     ''' <summary>
     ''' The button, the command and a right-click all end in Close, so every path saves here.
     ''' </summary>
-    Private Sub MainWindow_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub Window_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         GuardarDatosVentanaEnIni()
     End Sub
 

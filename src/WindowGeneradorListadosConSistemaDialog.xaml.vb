@@ -30,13 +30,13 @@ Public Class WindowGeneradorListadosConSistemaDialog
 
 
     'EVENTOS ...........................................................................................................
-    Private Sub MainWindow_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
+    Private Sub Window_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
         ' Initialized is raised once InitializeComponent has applied the XAML, so these values
         ' override the XAML size and WindowStartupLocation is already set when it is tested.
         LeerDatosVentanaDeIni()
     End Sub
 
-    Private Sub MainWindow_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub Window_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         ' Aceptar and Cancelar both end in Close, so geometry is saved on every way out of the
         ' window.
         GuardarDatosVentanaEnIni()

@@ -23,11 +23,11 @@ Partial Public Class WindowMuestraFotoJalvavel
     ''' Raised during InitializeComponent, before the window is shown, so the restored values are in
     ''' place for the first layout.
     ''' </summary>
-    Private Sub MainWindow_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
+    Private Sub Window_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
         LeerDatosVentanaDeIni()
     End Sub
 
-    Private Sub MainWindow_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub Window_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         GuardarDatosVentanaEnIni()
     End Sub
 

@@ -89,7 +89,7 @@ Public Class WindowsEscojeDirectorioDialogAyudaContenidos
     ''' <summary>
     ''' Inicializar los campos del Formulario
     ''' </summary>
-    Private Sub MainWindow_Initialized(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Initialized
+    Private Sub Window_Initialized(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Initialized
 
         Me.InicializacionCamposFormulario()
 
@@ -227,7 +227,7 @@ Public Class WindowsEscojeDirectorioDialogAyudaContenidos
     ''' Settings are saved on every close, because the Close command, the right click and the button
     ''' all go through Close.
     ''' </summary>
-    Private Sub MainWindow_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub Window_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
         GuardarDatosVentanaEnIni()
 
