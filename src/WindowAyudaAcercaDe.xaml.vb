@@ -28,38 +28,38 @@ Partial Public Class WindowAyudaAcercaDe
     End Sub
 
     Private Sub InicializacionCamposFormulario()
-        Dim obj As New WrapperLecturaFicheroAssemblyInfo()
-        Me.textBoxName.Text = obj.AssemblyTitle
-        Using gt As New Util.Menus.GetVersionInfo(NameOf(WindowAyudaAcercaDe))
-            Me.textBoxVersion.Text = gt.GetVersionFechaCompilacion()
+        Dim infoEnsamblado As New WrapperLecturaFicheroAssemblyInfo()
+        Me.textBoxName.Text = infoEnsamblado.AssemblyTitle
+        Using versionInfo As New Util.Menus.GetVersionInfo(NameOf(WindowAyudaAcercaDe))
+            Me.textBoxVersion.Text = versionInfo.GetVersionFechaCompilacion()
         End Using
 
-        Me.textBoxCopyRight.Text = obj.AssemblyCopyright
-        Me.textBoxDescripcion.Text = obj.AssemblyDescription
+        Me.textBoxCopyRight.Text = infoEnsamblado.AssemblyCopyright
+        Me.textBoxDescripcion.Text = infoEnsamblado.AssemblyDescription
     End Sub
 
     Private Sub LeerDatosVentanaDeIni()
         Try
             ' The INI file is named after the module file without its extension ("App.exe" becomes
             ' "App"), and the section is this class's name.
-            Dim m As String = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
-            Dim c As String = MethodBase.GetCurrentMethod().DeclaringType().Name
-            Using f As New IniFile(m)
+            Dim nombreDeFichero As String = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
+            Dim nombreDeSeccion As String = MethodBase.GetCurrentMethod().DeclaringType().Name
+            Using ficheroIni As New IniFile(nombreDeFichero)
                 ' Size and position are restored only when a stored Left is above 0. On the first
                 ' run the key is missing, so the default 0 keeps the XAML size of 520x360. A saved
                 ' Left of 0 or less is also skipped.
-                If f.GetDouble(c, CLAVE_LEFT, 0) > 0 Then
+                If ficheroIni.GetDouble(nombreDeSeccion, CLAVE_LEFT, 0) > 0 Then
                     ' When the window is opened centred on an owner, the stored position is
                     ' ignored so the centring is kept. The stored size is still applied.
                     If Me.WindowStartupLocation <> Windows.WindowStartupLocation.CenterOwner Then
-                        Me.Left = f.GetDouble(c, CLAVE_LEFT, 0)
-                        Me.Top = f.GetDouble(c, CLAVE_TOP, 0)
+                        Me.Left = ficheroIni.GetDouble(nombreDeSeccion, CLAVE_LEFT, 0)
+                        Me.Top = ficheroIni.GetDouble(nombreDeSeccion, CLAVE_TOP, 0)
                     End If
-                    Me.Width = f.GetDouble(c, CLAVE_WIDTH, 0)
-                    Me.Height = f.GetDouble(c, CLAVE_HEIGHT, 0)
+                    Me.Width = ficheroIni.GetDouble(nombreDeSeccion, CLAVE_WIDTH, 0)
+                    Me.Height = ficheroIni.GetDouble(nombreDeSeccion, CLAVE_HEIGHT, 0)
                 End If
-                Me.Topmost = f.GetBoolean(c, CLAVE_TOP_MOST, False)
-                Me.WindowState = f.GetInt32(c, CLAVE_WINDOW_STATE, 0)
+                Me.Topmost = ficheroIni.GetBoolean(nombreDeSeccion, CLAVE_TOP_MOST, False)
+                Me.WindowState = ficheroIni.GetInt32(nombreDeSeccion, CLAVE_WINDOW_STATE, 0)
             End Using
         Catch ex As Exception
             Using sw As New StringWriter
@@ -78,26 +78,26 @@ Partial Public Class WindowAyudaAcercaDe
     Private Sub GuardarDatosVentanaEnIni()
 
         Try
-            Dim m As String = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
-            Dim c As String = MethodBase.GetCurrentMethod().DeclaringType().Name
-            Using f As New IniFile(m)
+            Dim nombreDeFichero As String = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
+            Dim nombreDeSeccion As String = MethodBase.GetCurrentMethod().DeclaringType().Name
+            Using ficheroIni As New IniFile(nombreDeFichero)
                 ' When the window is maximized or minimized, Left/Top/Width/Height do not hold its
                 ' normal bounds. RestoreBounds is saved instead, so a later Normal window reopens
                 ' at its normal-state rectangle.
                 If Me.WindowState = Windows.WindowState.Normal Then
-                    f.WriteValue(c, CLAVE_LEFT, Me.Left)
-                    f.WriteValue(c, CLAVE_TOP, Me.Top)
-                    f.WriteValue(c, CLAVE_WIDTH, Me.Width)
-                    f.WriteValue(c, CLAVE_HEIGHT, Me.Height)
+                    ficheroIni.WriteValue(nombreDeSeccion, CLAVE_LEFT, Me.Left)
+                    ficheroIni.WriteValue(nombreDeSeccion, CLAVE_TOP, Me.Top)
+                    ficheroIni.WriteValue(nombreDeSeccion, CLAVE_WIDTH, Me.Width)
+                    ficheroIni.WriteValue(nombreDeSeccion, CLAVE_HEIGHT, Me.Height)
                 Else
-                    f.WriteValue(c, CLAVE_LEFT, Me.RestoreBounds.Left)
-                    f.WriteValue(c, CLAVE_TOP, Me.RestoreBounds.Top)
-                    f.WriteValue(c, CLAVE_WIDTH, Me.RestoreBounds.Width)
-                    f.WriteValue(c, CLAVE_HEIGHT, Me.RestoreBounds.Height)
+                    ficheroIni.WriteValue(nombreDeSeccion, CLAVE_LEFT, Me.RestoreBounds.Left)
+                    ficheroIni.WriteValue(nombreDeSeccion, CLAVE_TOP, Me.RestoreBounds.Top)
+                    ficheroIni.WriteValue(nombreDeSeccion, CLAVE_WIDTH, Me.RestoreBounds.Width)
+                    ficheroIni.WriteValue(nombreDeSeccion, CLAVE_HEIGHT, Me.RestoreBounds.Height)
                 End If
-                f.WriteValue(c, CLAVE_TOP_MOST, Me.Topmost)
-                f.WriteValue(c, CLAVE_WINDOW_STATE, CInt(Me.WindowState).ToString())
-                f.Flush()
+                ficheroIni.WriteValue(nombreDeSeccion, CLAVE_TOP_MOST, Me.Topmost)
+                ficheroIni.WriteValue(nombreDeSeccion, CLAVE_WINDOW_STATE, CInt(Me.WindowState).ToString())
+                ficheroIni.Flush()
             End Using
         Catch ex As Exception
             Using sw As New StringWriter
@@ -142,9 +142,9 @@ Partial Public Class WindowAyudaAcercaDe
     End Sub
 
     Private Sub HiperlinkDescripcionAmpliada_Click(sender As Object, e As RoutedEventArgs)
-        Dim w As WindowAyudaContenidos = New WindowAyudaContenidos With {.Owner = Me, .WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner}
-        w.ShowDialog()
-        w.Close()
+        Dim ventanaContenidos As WindowAyudaContenidos = New WindowAyudaContenidos With {.Owner = Me, .WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner}
+        ventanaContenidos.ShowDialog()
+        ventanaContenidos.Close()
 
     End Sub
 

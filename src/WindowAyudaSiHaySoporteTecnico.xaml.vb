@@ -52,33 +52,33 @@ Public Class WindowAyudaSiHaySoporteTecnico
 
 
             ' File name is the module name without extension: "App.exe" gives "App".
-            Dim Owner_Current As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name) 'Esto indicará el nombre de nuestro proyecto
+            Dim nombreFichero As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name) 'Esto indicará el nombre de nuestro proyecto
 
-            Dim Owner_Relation_Opcional_AreaCurrent As String
+            Dim nombreSeccion As String
 
-            Owner_Relation_Opcional_AreaCurrent = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
+            nombreSeccion = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
 
-            Using ventana_ini As New Dll_Wpf_UC_Libreria_2020.Util.Ini.IniFile(Owner_Current)
+            Using ventana_ini As New Dll_Wpf_UC_Libreria_2020.Util.Ini.IniFile(nombreFichero)
 
                 ' Left above 0 marks saved geometry. A window last closed at Left 0 or with
                 ' negative Left, as on a monitor left of the primary, gets neither position nor
                 ' size back.
-                If ventana_ini.GetDouble(Owner_Relation_Opcional_AreaCurrent, WIN_LEFT, 0) > 0 Then
+                If ventana_ini.GetDouble(nombreSeccion, WIN_LEFT, 0) > 0 Then
                     ' With CenterOwner the owner's centering wins, and only the size is restored.
                     If WindowStartupLocation <> System.Windows.WindowStartupLocation.CenterOwner Then
-                        Me.Left = ventana_ini.GetDouble(Owner_Relation_Opcional_AreaCurrent, WIN_LEFT, 0)
-                        Me.Top = ventana_ini.GetDouble(Owner_Relation_Opcional_AreaCurrent, WIN_TOP, 0)
+                        Me.Left = ventana_ini.GetDouble(nombreSeccion, WIN_LEFT, 0)
+                        Me.Top = ventana_ini.GetDouble(nombreSeccion, WIN_TOP, 0)
                     End If
-                    Me.Width = ventana_ini.GetDouble(Owner_Relation_Opcional_AreaCurrent, WIN_WIDTH, 0)
-                    Me.Height = ventana_ini.GetDouble(Owner_Relation_Opcional_AreaCurrent, WIN_HEIGHT, 0)
+                    Me.Width = ventana_ini.GetDouble(nombreSeccion, WIN_WIDTH, 0)
+                    Me.Height = ventana_ini.GetDouble(nombreSeccion, WIN_HEIGHT, 0)
                 End If
 
                 ' Applied even when geometry is skipped. Missing keys give False and 0, which is
                 ' Normal.
-                Me.Topmost = ventana_ini.GetBoolean(Owner_Relation_Opcional_AreaCurrent, WIN_TOP_MOST, False)
+                Me.Topmost = ventana_ini.GetBoolean(nombreSeccion, WIN_TOP_MOST, False)
                 ' The integer maps to WindowState as the save writes it: 0 Normal, 1 Minimized, 2
                 ' Maximized.
-                Me.WindowState = ventana_ini.GetInt32(Owner_Relation_Opcional_AreaCurrent, WIN_WINDOW_STATE, 0)
+                Me.WindowState = ventana_ini.GetInt32(nombreSeccion, WIN_WINDOW_STATE, 0)
 
             End Using
         Catch ex As Exception
@@ -130,29 +130,29 @@ Public Class WindowAyudaSiHaySoporteTecnico
         Try
 
 
-            Dim Owner_Current As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name) 'Esto indicará el nombre de nuestro proyecto
+            Dim nombreFichero As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name) 'Esto indicará el nombre de nuestro proyecto
 
-            Dim Owner_Relation_Opcional_AreaCurrent As String
+            Dim nombreSeccion As String
 
-            Owner_Relation_Opcional_AreaCurrent = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
+            nombreSeccion = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
 
-            Using ventana_ini As New Dll_Wpf_UC_Libreria_2020.Util.Ini.IniFile(Owner_Current)
+            Using ventana_ini As New Dll_Wpf_UC_Libreria_2020.Util.Ini.IniFile(nombreFichero)
 
                 ' When minimized or maximized the live bounds are not the normal size, but
                 ' RestoreBounds is, so the reopened window gets a usable rectangle.
                 If Me.WindowState = System.Windows.WindowState.Normal Then
-                    ventana_ini.WriteValue(Owner_Relation_Opcional_AreaCurrent, WIN_LEFT, Me.Left)
-                    ventana_ini.WriteValue(Owner_Relation_Opcional_AreaCurrent, WIN_TOP, Me.Top)
-                    ventana_ini.WriteValue(Owner_Relation_Opcional_AreaCurrent, WIN_WIDTH, Me.Width)
-                    ventana_ini.WriteValue(Owner_Relation_Opcional_AreaCurrent, WIN_HEIGHT, Me.Height)
+                    ventana_ini.WriteValue(nombreSeccion, WIN_LEFT, Me.Left)
+                    ventana_ini.WriteValue(nombreSeccion, WIN_TOP, Me.Top)
+                    ventana_ini.WriteValue(nombreSeccion, WIN_WIDTH, Me.Width)
+                    ventana_ini.WriteValue(nombreSeccion, WIN_HEIGHT, Me.Height)
                 Else
-                    ventana_ini.WriteValue(Owner_Relation_Opcional_AreaCurrent, WIN_LEFT, Me.RestoreBounds.Left)
-                    ventana_ini.WriteValue(Owner_Relation_Opcional_AreaCurrent, WIN_TOP, Me.RestoreBounds.Top)
-                    ventana_ini.WriteValue(Owner_Relation_Opcional_AreaCurrent, WIN_WIDTH, Me.RestoreBounds.Width)
-                    ventana_ini.WriteValue(Owner_Relation_Opcional_AreaCurrent, WIN_HEIGHT, Me.RestoreBounds.Height)
+                    ventana_ini.WriteValue(nombreSeccion, WIN_LEFT, Me.RestoreBounds.Left)
+                    ventana_ini.WriteValue(nombreSeccion, WIN_TOP, Me.RestoreBounds.Top)
+                    ventana_ini.WriteValue(nombreSeccion, WIN_WIDTH, Me.RestoreBounds.Width)
+                    ventana_ini.WriteValue(nombreSeccion, WIN_HEIGHT, Me.RestoreBounds.Height)
                 End If
-                ventana_ini.WriteValue(Owner_Relation_Opcional_AreaCurrent, WIN_TOP_MOST, Me.Topmost)
-                ventana_ini.WriteValue(Owner_Relation_Opcional_AreaCurrent, WIN_WINDOW_STATE, CInt(Me.WindowState).ToString())
+                ventana_ini.WriteValue(nombreSeccion, WIN_TOP_MOST, Me.Topmost)
+                ventana_ini.WriteValue(nombreSeccion, WIN_WINDOW_STATE, CInt(Me.WindowState).ToString())
                 ventana_ini.Flush()
             End Using
         Catch ex As Exception

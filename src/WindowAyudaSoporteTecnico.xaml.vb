@@ -60,24 +60,24 @@ Partial Public Class WindowAyudaSoporteTecnico
         Try
             ' The IniFile is built from the module name without its extension. Values are grouped
             ' under the class name, so each window keeps its own entries.
-            Dim nombreSeccionINI As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
-            Dim nombreClaveINI As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
-            Using iniFile = New IniFile(nombreSeccionINI)
+            Dim nombreFicheroINI As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
+            Dim nombreSeccionINI As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
+            Using iniFile = New IniFile(nombreFicheroINI)
                 'Tiene que tener algo, en este caso usa el Left como ReferenciaInicial, 
                 'si supiese como ver si el INI existe lo comentaria.
-                If iniFile.GetDouble(nombreClaveINI, CLAVE_LEFT, 0) > 0 Then
+                If iniFile.GetDouble(nombreSeccionINI, CLAVE_LEFT, 0) > 0 Then
                     'En la recuperación de valores si está centrada en la ventana principal, pasa de recuperar estos dos valores.
                     If WindowStartupLocation <> WindowStartupLocation.CenterOwner Then
                         ' Under CenterOwner the owner decides the placement, so only the width and
                         ' height are restored.
-                        Me.Left = iniFile.GetDouble(nombreClaveINI, CLAVE_LEFT, 0)
-                        Me.Top = iniFile.GetDouble(nombreClaveINI, CLAVE_TOP, 0)
+                        Me.Left = iniFile.GetDouble(nombreSeccionINI, CLAVE_LEFT, 0)
+                        Me.Top = iniFile.GetDouble(nombreSeccionINI, CLAVE_TOP, 0)
                     End If
-                    Me.Width = iniFile.GetDouble(nombreClaveINI, CLAVE_WIDTH, 0)
-                    Me.Height = iniFile.GetDouble(nombreClaveINI, CLAVE_HEIGHT, 0)
+                    Me.Width = iniFile.GetDouble(nombreSeccionINI, CLAVE_WIDTH, 0)
+                    Me.Height = iniFile.GetDouble(nombreSeccionINI, CLAVE_HEIGHT, 0)
                 End If
-                Me.Topmost = iniFile.GetBoolean(nombreClaveINI, CLAVE_TOP_MOST, False)
-                Me.WindowState = iniFile.GetInt32(nombreClaveINI, CLAVE_WINDOW_STATE, WindowState.Normal)
+                Me.Topmost = iniFile.GetBoolean(nombreSeccionINI, CLAVE_TOP_MOST, False)
+                Me.WindowState = iniFile.GetInt32(nombreSeccionINI, CLAVE_WINDOW_STATE, WindowState.Normal)
             End Using
         Catch ex As Exception
             ' Errors are not swallowed. They are rethrown with the original as the inner
@@ -105,25 +105,25 @@ Partial Public Class WindowAyudaSoporteTecnico
         'Este código va con cada WindowTal.XAML.VB 
         'OJO: Esta forma de grabar solo se ha testeado en WIN10
         Try
-            Dim nombreSeccionINI As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
-            Dim nombreClaveINI As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
-            Using iniFile = New IniFile(nombreSeccionINI)
+            Dim nombreFicheroINI As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
+            Dim nombreSeccionINI As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
+            Using iniFile = New IniFile(nombreFicheroINI)
                 ' When maximized or minimized, Left, Top, Width and Height do not give the normal
                 ' frame. RestoreBounds does. For example, a window maximized from 200,150 at
                 ' 800x600 stores those four numbers, not the screen size.
                 If Me.WindowState = Windows.WindowState.Normal Then
-                    iniFile.WriteValue(nombreClaveINI, CLAVE_LEFT, Me.Left)
-                    iniFile.WriteValue(nombreClaveINI, CLAVE_TOP, Me.Top)
-                    iniFile.WriteValue(nombreClaveINI, CLAVE_WIDTH, Me.Width)
-                    iniFile.WriteValue(nombreClaveINI, CLAVE_HEIGHT, Me.Height)
+                    iniFile.WriteValue(nombreSeccionINI, CLAVE_LEFT, Me.Left)
+                    iniFile.WriteValue(nombreSeccionINI, CLAVE_TOP, Me.Top)
+                    iniFile.WriteValue(nombreSeccionINI, CLAVE_WIDTH, Me.Width)
+                    iniFile.WriteValue(nombreSeccionINI, CLAVE_HEIGHT, Me.Height)
                 Else
-                    iniFile.WriteValue(nombreClaveINI, CLAVE_LEFT, Me.RestoreBounds.Left)
-                    iniFile.WriteValue(nombreClaveINI, CLAVE_TOP, Me.RestoreBounds.Top)
-                    iniFile.WriteValue(nombreClaveINI, CLAVE_WIDTH, Me.RestoreBounds.Width)
-                    iniFile.WriteValue(nombreClaveINI, CLAVE_HEIGHT, Me.RestoreBounds.Height)
+                    iniFile.WriteValue(nombreSeccionINI, CLAVE_LEFT, Me.RestoreBounds.Left)
+                    iniFile.WriteValue(nombreSeccionINI, CLAVE_TOP, Me.RestoreBounds.Top)
+                    iniFile.WriteValue(nombreSeccionINI, CLAVE_WIDTH, Me.RestoreBounds.Width)
+                    iniFile.WriteValue(nombreSeccionINI, CLAVE_HEIGHT, Me.RestoreBounds.Height)
                 End If
-                iniFile.WriteValue(nombreClaveINI, CLAVE_TOP_MOST, Me.Topmost)
-                iniFile.WriteValue(nombreClaveINI, CLAVE_WINDOW_STATE, CInt(Me.WindowState).ToString)
+                iniFile.WriteValue(nombreSeccionINI, CLAVE_TOP_MOST, Me.Topmost)
+                iniFile.WriteValue(nombreSeccionINI, CLAVE_WINDOW_STATE, CInt(Me.WindowState).ToString)
                 iniFile.Flush()
             End Using
         Catch ex As Exception

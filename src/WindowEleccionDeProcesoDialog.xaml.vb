@@ -58,42 +58,42 @@ Public Class WindowEleccionDeProcesoDialog
 
     Private Sub LeerDatosVentanaDeIni()
         Try
-            Dim locNombreDeSeccionEnIni As String
+            Dim locNombreDeFicheroIni As String
             ' The module file name without extension is passed to IniFile, and the class name is
             ' the first argument of every Get and Write call, so each window keeps its own group
             ' of keys.
-            locNombreDeSeccionEnIni = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
+            locNombreDeFicheroIni = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
 
-            Dim locNombreDeClaseEnIni As String
-            locNombreDeClaseEnIni = MethodBase.GetCurrentMethod().DeclaringType.Name
+            Dim locNombreDeSeccionEnIni As String
+            locNombreDeSeccionEnIni = MethodBase.GetCurrentMethod().DeclaringType.Name
 
-            Using miIni As New Dll_Wpf_UC_Libreria_2020.Util.Ini.IniFile(locNombreDeSeccionEnIni)
+            Using miIni As New Dll_Wpf_UC_Libreria_2020.Util.Ini.IniFile(locNombreDeFicheroIni)
                 With miIni
 
                     ' A missing key reads as 0, so on first run the XAML size of 450x300 is kept.
                     ' A window saved at Left 0 or at a negative Left also keeps that default size.
-                    If (.GetDouble(locNombreDeClaseEnIni, "Left", 0) > 0) Then
+                    If (.GetDouble(locNombreDeSeccionEnIni, "Left", 0) > 0) Then
                         'solo leerá estos datos si el valor Left> 0
                         If (Me.WindowStartupLocation <> WindowStartupLocation.CenterOwner) Then
                             ' The position is skipped when the window is centred on its owner, so
                             ' the owner placement wins over the stored one.
-                            Me.Left = .GetDouble(locNombreDeClaseEnIni, "Left", 0)
-                            Me.Top = .GetDouble(locNombreDeClaseEnIni, "Top", 0)
+                            Me.Left = .GetDouble(locNombreDeSeccionEnIni, "Left", 0)
+                            Me.Top = .GetDouble(locNombreDeSeccionEnIni, "Top", 0)
                         End If
-                        Me.Width = .GetDouble(locNombreDeClaseEnIni, "Width", 0)
-                        Me.Height = .GetDouble(locNombreDeClaseEnIni, "Height", 0)
+                        Me.Width = .GetDouble(locNombreDeSeccionEnIni, "Width", 0)
+                        Me.Height = .GetDouble(locNombreDeSeccionEnIni, "Height", 0)
 
                     End If
-                    Me.Topmost = .GetBoolean(locNombreDeClaseEnIni, "Topmost", False)
+                    Me.Topmost = .GetBoolean(locNombreDeSeccionEnIni, "Topmost", False)
 
                     ' The stored integer is cast straight to WindowState; a missing key gives 0,
                     ' which is Normal.
-                    Me.WindowState = CType(.GetInt32(locNombreDeClaseEnIni, "WindowState", 0), WindowState)
+                    Me.WindowState = CType(.GetInt32(locNombreDeSeccionEnIni, "WindowState", 0), WindowState)
 
                     ' These defaults (False and True) match the XAML, where the operating-system
                     ' option starts checked.
-                    Me.RadioButtonUsandoProgramacionInterna.IsChecked = .GetBoolean(locNombreDeClaseEnIni, "RadioButtonUsandoProgramacionInterna", False)
-                    Me.RadioButtonUsandoSistemaOperativo.IsChecked = .GetBoolean(locNombreDeClaseEnIni, "RadioButtonUsandoSistemaOperativo", True)
+                    Me.RadioButtonUsandoProgramacionInterna.IsChecked = .GetBoolean(locNombreDeSeccionEnIni, "RadioButtonUsandoProgramacionInterna", False)
+                    Me.RadioButtonUsandoSistemaOperativo.IsChecked = .GetBoolean(locNombreDeSeccionEnIni, "RadioButtonUsandoSistemaOperativo", True)
 
                 End With
             End Using
@@ -114,34 +114,34 @@ Public Class WindowEleccionDeProcesoDialog
 
     Private Sub GuardarDatosVentanaEnIni()
         Try
+            Dim locNombreDeFicheroIni As String
+            locNombreDeFicheroIni = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
+
             Dim locNombreDeSeccionEnIni As String
-            locNombreDeSeccionEnIni = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
+            locNombreDeSeccionEnIni = MethodBase.GetCurrentMethod().DeclaringType.Name
 
-            Dim locNombreDeClaseEnIni As String
-            locNombreDeClaseEnIni = MethodBase.GetCurrentMethod().DeclaringType.Name
-
-            Using miIni As New Dll_Wpf_UC_Libreria_2020.Util.Ini.IniFile(locNombreDeSeccionEnIni)
+            Using miIni As New Dll_Wpf_UC_Libreria_2020.Util.Ini.IniFile(locNombreDeFicheroIni)
                 With miIni
                     If (Me.WindowState = WindowState.Normal) Then
-                        .WriteValue(locNombreDeClaseEnIni, "Left", Me.Left)
-                        .WriteValue(locNombreDeClaseEnIni, "Top", Me.Top)
-                        .WriteValue(locNombreDeClaseEnIni, "Width", Me.Width)
-                        .WriteValue(locNombreDeClaseEnIni, "Height", Me.Height)
+                        .WriteValue(locNombreDeSeccionEnIni, "Left", Me.Left)
+                        .WriteValue(locNombreDeSeccionEnIni, "Top", Me.Top)
+                        .WriteValue(locNombreDeSeccionEnIni, "Width", Me.Width)
+                        .WriteValue(locNombreDeSeccionEnIni, "Height", Me.Height)
                     Else
                         ' When maximized or minimized, RestoreBounds holds the normal-state
                         ' rectangle. Storing it means the next open restores a usable size and not
                         ' the maximized one.
-                        .WriteValue(locNombreDeClaseEnIni, "Left", Me.RestoreBounds.Left)
-                        .WriteValue(locNombreDeClaseEnIni, "Top", Me.RestoreBounds.Top)
-                        .WriteValue(locNombreDeClaseEnIni, "Width", Me.RestoreBounds.Width)
-                        .WriteValue(locNombreDeClaseEnIni, "Height", Me.RestoreBounds.Height)
+                        .WriteValue(locNombreDeSeccionEnIni, "Left", Me.RestoreBounds.Left)
+                        .WriteValue(locNombreDeSeccionEnIni, "Top", Me.RestoreBounds.Top)
+                        .WriteValue(locNombreDeSeccionEnIni, "Width", Me.RestoreBounds.Width)
+                        .WriteValue(locNombreDeSeccionEnIni, "Height", Me.RestoreBounds.Height)
                     End If
-                    .WriteValue(locNombreDeClaseEnIni, "Topmost", Me.Topmost)
-                    .WriteValue(locNombreDeClaseEnIni, "WindowState", CInt(Me.WindowState).ToString())
+                    .WriteValue(locNombreDeSeccionEnIni, "Topmost", Me.Topmost)
+                    .WriteValue(locNombreDeSeccionEnIni, "WindowState", CInt(Me.WindowState).ToString())
 
                     ' IsChecked is nullable; Convert.ToBoolean turns Nothing into False.
-                    .WriteValue(locNombreDeClaseEnIni, "RadioButtonUsandoProgramacionInterna", Convert.ToBoolean(Me.RadioButtonUsandoProgramacionInterna.IsChecked))
-                    .WriteValue(locNombreDeClaseEnIni, "RadioButtonUsandoSistemaOperativo", Convert.ToBoolean(Me.RadioButtonUsandoSistemaOperativo.IsChecked))
+                    .WriteValue(locNombreDeSeccionEnIni, "RadioButtonUsandoProgramacionInterna", Convert.ToBoolean(Me.RadioButtonUsandoProgramacionInterna.IsChecked))
+                    .WriteValue(locNombreDeSeccionEnIni, "RadioButtonUsandoSistemaOperativo", Convert.ToBoolean(Me.RadioButtonUsandoSistemaOperativo.IsChecked))
 
                     .Flush()
                 End With
@@ -190,7 +190,7 @@ Public Class WindowEleccionDeProcesoDialog
 
     Private Sub MenuAyudaContenidosCmd_Executed(sender As Object, e As Input.ExecutedRoutedEventArgs)
 
-        AccionMenuAudaContendios()
+        AccionMenuAyudaContenidos()
 
         e.Handled = True
     End Sub
@@ -220,7 +220,7 @@ Public Class WindowEleccionDeProcesoDialog
         Me.Close()
     End Sub
 
-    Private Sub AccionMenuAudaContendios()
+    Private Sub AccionMenuAyudaContenidos()
         Dim miVentana As System.Windows.Window
 
         miVentana = New WindowEleccionDeProcesoDialogAyudaContenidos()
@@ -239,37 +239,37 @@ Public Class WindowEleccionDeProcesoDialog
     ''' </summary>
     ''' <returns></returns>
     Private Function CodigoAccionBotonAceptar() As Boolean
-        Dim EsCorrectoLoCliente As Boolean
-        EsCorrectoLoCliente = False
+        Dim esCorrectaLaAccion As Boolean
+        esCorrectaLaAccion = False
 
-        Dim miVentana As WindowsEscojeDirectorioDialog
-        Dim miVentana2 As WindowGeneradorListadosConSistemaDialog
+        Dim miVentanaEscojeDirectorio As WindowsEscojeDirectorioDialog
+        Dim miVentanaGenerador As WindowGeneradorListadosConSistemaDialog
 
         ' Both checks run, and the shared GroupName keeps at most one button checked. If the INI
         ' leaves neither checked, the result stays False and the dialog stays open.
         If Me.RadioButtonUsandoProgramacionInterna.IsChecked = True Then
 
-            EsCorrectoLoCliente = True
+            esCorrectaLaAccion = True
 
-            miVentana = New WindowsEscojeDirectorioDialog()
+            miVentanaEscojeDirectorio = New WindowsEscojeDirectorioDialog()
 
-            miVentana.Owner = Me
+            miVentanaEscojeDirectorio.Owner = Me
 
-            miVentana.WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner
+            miVentanaEscojeDirectorio.WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner
 
             ' The fields are only assigned after a child dialog returns True, so on first use
             ' these pass Nothing.
-            miVentana.ZDirectorioInicialString = Me.ZDirectorioInicialString
-            miVentana.ZNombreFicheroParaGrabarLaListaObtenida = Me.ZNombreFicheroParaGrabarLaListaObtenida
+            miVentanaEscojeDirectorio.ZDirectorioInicialString = Me.ZDirectorioInicialString
+            miVentanaEscojeDirectorio.ZNombreFicheroParaGrabarLaListaObtenida = Me.ZNombreFicheroParaGrabarLaListaObtenida
 
-            If miVentana.ShowDialog() = True Then
+            If miVentanaEscojeDirectorio.ShowDialog() = True Then
 
                 'devolver 
-                campoDirectorioInicialString = miVentana.ZDirectorioInicialString
-                campoNombreFicheroParaGrabarLaListaObtenida = miVentana.ZNombreFicheroParaGrabarLaListaObtenida
+                campoDirectorioInicialString = miVentanaEscojeDirectorio.ZDirectorioInicialString
+                campoNombreFicheroParaGrabarLaListaObtenida = miVentanaEscojeDirectorio.ZNombreFicheroParaGrabarLaListaObtenida
 
             Else
-                EsCorrectoLoCliente = False
+                esCorrectaLaAccion = False
                 ' Cancelling the sub-dialog also closes this dialog with DialogResult False.
                 AccionBotonCancelar()
 
@@ -281,25 +281,25 @@ Public Class WindowEleccionDeProcesoDialog
 
         If Me.RadioButtonUsandoSistemaOperativo.IsChecked = True Then
 
-            EsCorrectoLoCliente = True
+            esCorrectaLaAccion = True
 
-            miVentana2 = New WindowGeneradorListadosConSistemaDialog()
+            miVentanaGenerador = New WindowGeneradorListadosConSistemaDialog()
 
-            miVentana2.Owner = Me
+            miVentanaGenerador.Owner = Me
 
-            miVentana2.WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner
+            miVentanaGenerador.WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner
 
-            miVentana2.ZDirectorioInicialString = Me.ZDirectorioInicialString
-            miVentana2.ZNombreFicheroParaGrabarLaListaObtenida = Me.ZNombreFicheroParaGrabarLaListaObtenida
+            miVentanaGenerador.ZDirectorioInicialString = Me.ZDirectorioInicialString
+            miVentanaGenerador.ZNombreFicheroParaGrabarLaListaObtenida = Me.ZNombreFicheroParaGrabarLaListaObtenida
 
-            If miVentana2.ShowDialog() = True Then
+            If miVentanaGenerador.ShowDialog() = True Then
 
                 'devolver 
-                campoDirectorioInicialString = miVentana2.ZDirectorioInicialString
-                campoNombreFicheroParaGrabarLaListaObtenida = miVentana2.ZNombreFicheroParaGrabarLaListaObtenida
+                campoDirectorioInicialString = miVentanaGenerador.ZDirectorioInicialString
+                campoNombreFicheroParaGrabarLaListaObtenida = miVentanaGenerador.ZNombreFicheroParaGrabarLaListaObtenida
 
             Else
-                EsCorrectoLoCliente = False
+                esCorrectaLaAccion = False
                 AccionBotonCancelar()
 
             End If
@@ -310,7 +310,7 @@ Public Class WindowEleccionDeProcesoDialog
         ' __________________________________________
 
         'devolver este valor
-        Return EsCorrectoLoCliente
+        Return esCorrectaLaAccion
 
     End Function
 

@@ -54,28 +54,28 @@ Public Class WindowEleccionDeProcesoDialogAyudaContenidos
         Try
             ' Save and load must derive the same file and section names. For example, a module
             ' "App.exe" gives file "App", and renaming the class orphans its section.
-            Dim sNameFileIniAccessApp As String = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
-            Dim sNomGroupWindowFromIni As String = MethodBase.GetCurrentMethod().DeclaringType.Name
-            Using iniFaccessApp As New IniFile(sNameFileIniAccessApp)
+            Dim nombreFicheroIni As String = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
+            Dim nombreSeccionIni As String = MethodBase.GetCurrentMethod().DeclaringType.Name
+            Using ficheroIni As New IniFile(nombreFicheroIni)
                 ' A stored Left above 0 marks a saved record; a Left of 0 or less skips restoring
                 ' size as well as position.
-                If iniFaccessApp.GetDouble(sNomGroupWindowFromIni, "Left", 0) > 0 Then
+                If ficheroIni.GetDouble(nombreSeccionIni, "Left", 0) > 0 Then
                     ' The XAML sets CenterOwner, so centring wins over the saved Left/Top and only
                     ' Width/Height are applied.
                     If Not WindowStartupLocation = WindowStartupLocation.CenterOwner Then
-                        Me.Left = iniFaccessApp.GetDouble(sNomGroupWindowFromIni, "Left", 0)
-                        Me.Top = iniFaccessApp.GetDouble(sNomGroupWindowFromIni, "Top", 0)
+                        Me.Left = ficheroIni.GetDouble(nombreSeccionIni, "Left", 0)
+                        Me.Top = ficheroIni.GetDouble(nombreSeccionIni, "Top", 0)
                     End If
-                    Me.Width = iniFaccessApp.GetDouble(sNomGroupWindowFromIni, "Width", 0)
-                    Me.Height = iniFaccessApp.GetDouble(sNomGroupWindowFromIni, "Height", 0)
+                    Me.Width = ficheroIni.GetDouble(nombreSeccionIni, "Width", 0)
+                    Me.Height = ficheroIni.GetDouble(nombreSeccionIni, "Height", 0)
                 End If
-                Me.Topmost = iniFaccessApp.GetBoolean(sNomGroupWindowFromIni, "Topmost", False)
+                Me.Topmost = ficheroIni.GetBoolean(nombreSeccionIni, "Topmost", False)
                 ' Size is set before the state, so a window restored as maximized returns to its
                 ' saved normal size when un-maximized.
-                Me.WindowState = iniFaccessApp.GetInt32(sNomGroupWindowFromIni, "WindowState", 0)
+                Me.WindowState = ficheroIni.GetInt32(nombreSeccionIni, "WindowState", 0)
                 ' The default 10 matches the XAML, and the slider keeps any stored value within 8
                 ' to 32.
-                Me.sliderFontSize.Value = iniFaccessApp.GetDouble(sNomGroupWindowFromIni, "sliderFontSize", 10)
+                Me.sliderFontSize.Value = ficheroIni.GetDouble(nombreSeccionIni, "sliderFontSize", 10)
             End Using
         Catch exIniFileDataRead As Exception
             Using swExTxtIni = New StringWriter
@@ -93,26 +93,26 @@ Public Class WindowEleccionDeProcesoDialogAyudaContenidos
 
     Private Sub GuardarDatosVentanaEnIni()
         Try
-            Dim sNameFileIniAccessApp As String = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
-            Dim sNomGroupWindowFromIni As String = MethodBase.GetCurrentMethod().DeclaringType.Name
-            Using iniFaccessApp As New IniFile(sNameFileIniAccessApp)
+            Dim nombreFicheroIni As String = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
+            Dim nombreSeccionIni As String = MethodBase.GetCurrentMethod().DeclaringType.Name
+            Using ficheroIni As New IniFile(nombreFicheroIni)
                 If WindowState = WindowState.Normal Then
-                    iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "Left", Left)
-                    iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "Top", Top)
-                    iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "Width", Width)
-                    iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "Height", Height)
+                    ficheroIni.WriteValue(nombreSeccionIni, "Left", Left)
+                    ficheroIni.WriteValue(nombreSeccionIni, "Top", Top)
+                    ficheroIni.WriteValue(nombreSeccionIni, "Width", Width)
+                    ficheroIni.WriteValue(nombreSeccionIni, "Height", Height)
                 Else
                     ' When maximized or minimized, RestoreBounds saves the normal-state bounds, so
                     ' the next open gets a usable size, not the full-screen one.
-                    iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "Left", RestoreBounds.Left)
-                    iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "Top", RestoreBounds.Top)
-                    iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "Width", RestoreBounds.Width)
-                    iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "Height", RestoreBounds.Height)
+                    ficheroIni.WriteValue(nombreSeccionIni, "Left", RestoreBounds.Left)
+                    ficheroIni.WriteValue(nombreSeccionIni, "Top", RestoreBounds.Top)
+                    ficheroIni.WriteValue(nombreSeccionIni, "Width", RestoreBounds.Width)
+                    ficheroIni.WriteValue(nombreSeccionIni, "Height", RestoreBounds.Height)
                 End If
-                iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "Topmost", Topmost)
-                iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "WindowState", CInt(WindowState).ToString)
-                iniFaccessApp.WriteValue(sNomGroupWindowFromIni, "sliderFontSize", Me.sliderFontSize.Value)
-                iniFaccessApp.Flush()
+                ficheroIni.WriteValue(nombreSeccionIni, "Topmost", Topmost)
+                ficheroIni.WriteValue(nombreSeccionIni, "WindowState", CInt(WindowState).ToString)
+                ficheroIni.WriteValue(nombreSeccionIni, "sliderFontSize", Me.sliderFontSize.Value)
+                ficheroIni.Flush()
             End Using
         Catch exIniFileDataWrite As Exception
             Using swExTxtIni = New StringWriter

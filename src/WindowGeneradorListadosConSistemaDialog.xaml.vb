@@ -269,7 +269,7 @@ Public Class WindowGeneradorListadosConSistemaDialog
     ''' </summary>
     Private Sub MenuAyudaContenidosCmd_Executed(sender As Object, e As ExecutedRoutedEventArgs)
         'Codigo que se ejecuta al lanzar el evento 'click' sobre el MenuAyuda-Contenidos
-        AccionMenuAudaContendios()
+        AccionMenuAyudaContenidos()
         'Todo Ok efectuado este evento
         e.Handled = True
     End Sub
@@ -352,7 +352,7 @@ Public Class WindowGeneradorListadosConSistemaDialog
         Me.Close()
     End Sub
 
-    Private Sub AccionMenuAudaContendios()
+    Private Sub AccionMenuAyudaContenidos()
         'Submuestra el mensaje en pantalla, por si quieren capturarlo en ciertos casos
         MostrarMensajeError()
     End Sub

@@ -50,24 +50,24 @@ Partial Public Class WindowMuestraFotoJalvavel
         Try
             ' The IniFile comes from the module name without its extension. Entries go under this
             ' class name, so this window does not share values with others.
-            Dim nombreSeccionINI As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
-            Dim nombreClaveINI As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
-            Using iniFile = New IniFile(nombreSeccionINI)
+            Dim nombreFicheroINI As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
+            Dim nombreSeccionINI As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
+            Using iniFile = New IniFile(nombreFicheroINI)
                 'Tiene que tener algo, en este caso usa el Left como ReferenciaInicial, 
                 'si supiese como ver si el INI existe lo comentaria.
-                If iniFile.GetDouble(nombreClaveINI, "Left", 0) > 0 Then
+                If iniFile.GetDouble(nombreSeccionINI, "Left", 0) > 0 Then
                     'En la recuperación de valores si está centrada en la ventana principal, pasa de recuperar estos dos valores.
                     If WindowStartupLocation <> WindowStartupLocation.CenterOwner Then
                         ' With CenterOwner the owner fixes the position, so only the size is
                         ' applied.
-                        Me.Left = iniFile.GetDouble(nombreClaveINI, "Left", 0)
-                        Me.Top = iniFile.GetDouble(nombreClaveINI, "Top", 0)
+                        Me.Left = iniFile.GetDouble(nombreSeccionINI, "Left", 0)
+                        Me.Top = iniFile.GetDouble(nombreSeccionINI, "Top", 0)
                     End If
-                    Me.Width = iniFile.GetDouble(nombreClaveINI, "Width", 0)
-                    Me.Height = iniFile.GetDouble(nombreClaveINI, "Height", 0)
+                    Me.Width = iniFile.GetDouble(nombreSeccionINI, "Width", 0)
+                    Me.Height = iniFile.GetDouble(nombreSeccionINI, "Height", 0)
                 End If
-                Me.Topmost = iniFile.GetBoolean(nombreClaveINI, "Topmost", False)
-                Me.WindowState = iniFile.GetInt32(nombreClaveINI, "WindowState", WindowState.Normal)
+                Me.Topmost = iniFile.GetBoolean(nombreSeccionINI, "Topmost", False)
+                Me.WindowState = iniFile.GetInt32(nombreSeccionINI, "WindowState", WindowState.Normal)
             End Using
         Catch ex As Exception
             ' The error is rethrown with the original as the inner exception. A failed read
@@ -94,24 +94,24 @@ Partial Public Class WindowMuestraFotoJalvavel
         'Este código va con cada WindowTal.XAML.VB 
         'OJO: Esta forma de grabar solo se ha testeado en WIN10
         Try
-            Dim nombreSeccionINI As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
-            Dim nombreClaveINI As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
-            Using iniFile = New IniFile(nombreSeccionINI)
+            Dim nombreFicheroINI As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
+            Dim nombreSeccionINI As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
+            Using iniFile = New IniFile(nombreFicheroINI)
                 ' Outside Normal state the window's own bounds are not its normal frame.
                 ' RestoreBounds gives the size and position it returns to when restored.
                 If Me.WindowState = Windows.WindowState.Normal Then
-                    iniFile.WriteValue(nombreClaveINI, "Left", Me.Left)
-                    iniFile.WriteValue(nombreClaveINI, "Top", Me.Top)
-                    iniFile.WriteValue(nombreClaveINI, "Width", Me.Width)
-                    iniFile.WriteValue(nombreClaveINI, "Height", Me.Height)
+                    iniFile.WriteValue(nombreSeccionINI, "Left", Me.Left)
+                    iniFile.WriteValue(nombreSeccionINI, "Top", Me.Top)
+                    iniFile.WriteValue(nombreSeccionINI, "Width", Me.Width)
+                    iniFile.WriteValue(nombreSeccionINI, "Height", Me.Height)
                 Else
-                    iniFile.WriteValue(nombreClaveINI, "Left", Me.RestoreBounds.Left)
-                    iniFile.WriteValue(nombreClaveINI, "Top", Me.RestoreBounds.Top)
-                    iniFile.WriteValue(nombreClaveINI, "Width", Me.RestoreBounds.Width)
-                    iniFile.WriteValue(nombreClaveINI, "Height", Me.RestoreBounds.Height)
+                    iniFile.WriteValue(nombreSeccionINI, "Left", Me.RestoreBounds.Left)
+                    iniFile.WriteValue(nombreSeccionINI, "Top", Me.RestoreBounds.Top)
+                    iniFile.WriteValue(nombreSeccionINI, "Width", Me.RestoreBounds.Width)
+                    iniFile.WriteValue(nombreSeccionINI, "Height", Me.RestoreBounds.Height)
                 End If
-                iniFile.WriteValue(nombreClaveINI, "Topmost", Me.Topmost)
-                iniFile.WriteValue(nombreClaveINI, "WindowState", CInt(Me.WindowState).ToString)
+                iniFile.WriteValue(nombreSeccionINI, "Topmost", Me.Topmost)
+                iniFile.WriteValue(nombreSeccionINI, "WindowState", CInt(Me.WindowState).ToString)
                 iniFile.Flush()
             End Using
         Catch ex As Exception

@@ -90,7 +90,7 @@ Public Class WindowsEscojeDirectorioDialog
 
     Private Sub MenuAyudaContenidosCmd_Executed(sender As Object, e As System.Windows.Input.ExecutedRoutedEventArgs)
 
-        AccionMenuAudaContendios()
+        AccionMenuAyudaContenidos()
 
     End Sub
 
@@ -115,7 +115,7 @@ Public Class WindowsEscojeDirectorioDialog
 
     End Sub
 
-    Private Sub AccionMenuAudaContendios()
+    Private Sub AccionMenuAyudaContenidos()
 
         Dim zVenAyudaContenidos As WindowsEscojeDirectorioDialogAyudaContenidos = New WindowsEscojeDirectorioDialogAyudaContenidos
         ' The help window is modal over this dialog.
