@@ -141,14 +141,14 @@ Partial Public Class Application
 	Private Sub Application_Startup(ByVal sender As Object, ByVal e As StartupEventArgs) Handles Me.Startup
 
 		' $ trazas log
-		Dim folderGlobalWeb As LineaLog2020 = New LineaLog2020 With {
+		Dim registroInicio As LineaLog2020 = New LineaLog2020 With {
 			.EntryType = MyEventLogEntryType.AplicacionStartup,
 			.LocalizacionDelEvento = $"{campoNombreAplicacion} V{campoVersionInfo.Major}.{campoVersionInfo.Minor}",
 			.TextoDelEvento = "Application Startup"
 		}
 
 		Using miLogAplicacion As New LogAplicacion2020(campoNombreAplicacion)
-			miLogAplicacion.WriteEntry(folderGlobalWeb)
+			miLogAplicacion.WriteEntry(registroInicio)
 		End Using
 
 
@@ -157,7 +157,7 @@ Partial Public Class Application
 	Private Sub Application_Exit(ByVal sender As Object, ByVal e As ExitEventArgs) Handles Me.Exit
 
 		' $ trazas log
-		Dim folderGlobalWeb As LineaLog2020 = New LineaLog2020 With {
+		Dim registroSalida As LineaLog2020 = New LineaLog2020 With {
 			.EntryType = MyEventLogEntryType.AplicacionStartup,
 			.LocalizacionDelEvento = $"{campoNombreAplicacion} V{campoVersionInfo.Major}.{campoVersionInfo.Minor}",
 			.TextoDelEvento = "Application Exit"
@@ -165,7 +165,7 @@ Partial Public Class Application
 
 
 		Using miLogAplicacion As New LogAplicacion2020(campoNombreAplicacion)
-			miLogAplicacion.WriteEntry(folderGlobalWeb)
+			miLogAplicacion.WriteEntry(registroSalida)
 		End Using
 
 

@@ -65,7 +65,7 @@ Public Class MainWindow
                 End If
 
                 Me.Topmost = Ini.GetBoolean(nombreDeSeccion, "Topmost", False)
-                Me.WindowState = CType(Ini.GetInt32(nombreDeSeccion, "WindowState", 0), WindowState)
+                Me.WindowState = CType(Ini.GetInt32(nombreDeSeccion, "WindowState", WindowState.Normal), WindowState)
 
                 '-----------------------------------------------------------------------------------
                 ObjetoContenidoDirectorBusquedas.DatosDeBusqueda.DirectorioInicialDeBusquedaString =

@@ -59,7 +59,7 @@ Partial Public Class WindowAyudaAcercaDe
                     Me.Height = ficheroIni.GetDouble(nombreDeSeccion, CLAVE_HEIGHT, 0)
                 End If
                 Me.Topmost = ficheroIni.GetBoolean(nombreDeSeccion, CLAVE_TOP_MOST, False)
-                Me.WindowState = ficheroIni.GetInt32(nombreDeSeccion, CLAVE_WINDOW_STATE, 0)
+                Me.WindowState = ficheroIni.GetInt32(nombreDeSeccion, CLAVE_WINDOW_STATE, WindowState.Normal)
             End Using
         Catch ex As Exception
             Using sw As New StringWriter

@@ -73,7 +73,7 @@ Class WindowAyudaContenidos
                 Me.Topmost = Ini.GetBoolean(nombreSeccion, CLAVE_TOP_MOST, False)
                 ' Stored as the enum's integer (0 Normal, 1 Minimized, 2 Maximized); a missing key
                 ' gives Normal.
-                Me.WindowState = Ini.GetInt32(nombreSeccion, CLAVE_WINDOW_STATE, 0)
+                Me.WindowState = Ini.GetInt32(nombreSeccion, CLAVE_WINDOW_STATE, WindowState.Normal)
                 ' Default 10 matches the XAML; the slider clamps to 8..40 and snaps to whole
                 ' steps.
                 Me.sliderFontSize.Value = Ini.GetInt32(nombreSeccion, "SliderFontSizeValue", 10)
@@ -166,8 +166,7 @@ Class WindowAyudaContenidos
     Protected Friend ReadOnly Property GenerarTextoContenidos As String
         Get
             Dim objetoTexto As New Util.Menus.TextoDescripcionAplicacion
-            Dim rst As String = objetoTexto.GetDescripcion
-            Return rst
+            Return objetoTexto.GetDescripcion
         End Get
     End Property
 

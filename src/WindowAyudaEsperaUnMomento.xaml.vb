@@ -62,7 +62,7 @@ Class WindowAyudaEsperaUnMomento
                 End If
                 Me.Topmost = Ini.GetBoolean(nombreSeccion, CLAVE_TOP_MOST, False)
                 ' Integer enum value; a missing key gives 0, which is Normal.
-                Me.WindowState = Ini.GetInt32(nombreSeccion, CLAVE_WINDOW_STATE, 0)
+                Me.WindowState = Ini.GetInt32(nombreSeccion, CLAVE_WINDOW_STATE, WindowState.Normal)
 
             End Using
 

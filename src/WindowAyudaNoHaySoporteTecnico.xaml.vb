@@ -78,7 +78,7 @@ Public Class WindowAyudaNoHaySoporteTecnico
                 Me.Topmost = ventana_ini.GetBoolean(nombreSeccion, WIN_TOP_MOST, False)
                 ' The integer maps to WindowState as the save writes it: 0 Normal, 1 Minimized, 2
                 ' Maximized.
-                Me.WindowState = ventana_ini.GetInt32(nombreSeccion, WIN_WINDOW_STATE, 0)
+                Me.WindowState = ventana_ini.GetInt32(nombreSeccion, WIN_WINDOW_STATE, WindowState.Normal)
 
             End Using
         Catch ex As Exception

@@ -88,7 +88,7 @@ Public Class WindowEleccionDeProcesoDialog
 
                     ' The stored integer is cast straight to WindowState; a missing key gives 0,
                     ' which is Normal.
-                    Me.WindowState = CType(.GetInt32(locNombreDeSeccionEnIni, "WindowState", 0), WindowState)
+                    Me.WindowState = CType(.GetInt32(locNombreDeSeccionEnIni, "WindowState", WindowState.Normal), WindowState)
 
                     ' These defaults (False and True) match the XAML, where the operating-system
                     ' option starts checked.

@@ -72,7 +72,7 @@ Public Class WindowEleccionDeProcesoDialogAyudaContenidos
                 Me.Topmost = ficheroIni.GetBoolean(nombreSeccionIni, "Topmost", False)
                 ' Size is set before the state, so a window restored as maximized returns to its
                 ' saved normal size when un-maximized.
-                Me.WindowState = ficheroIni.GetInt32(nombreSeccionIni, "WindowState", 0)
+                Me.WindowState = ficheroIni.GetInt32(nombreSeccionIni, "WindowState", WindowState.Normal)
                 ' The default 10 matches the XAML, and the slider keeps any stored value within 8
                 ' to 32.
                 Me.sliderFontSize.Value = ficheroIni.GetDouble(nombreSeccionIni, "sliderFontSize", 10)

@@ -88,7 +88,7 @@ Public Class WindowGeneradorListadosConSistemaDialog
                 Me.Topmost = MisDatosIni.GetBoolean(NombreSeccion, "Topmost", False)
                 'En el fichero INI se graba como número, y al leerlo lo convertimos en
                 'su estado original.
-                Me.WindowState = CType(MisDatosIni.GetInt32(NombreSeccion, "WindowState", 0), WindowState)
+                Me.WindowState = CType(MisDatosIni.GetInt32(NombreSeccion, "WindowState", WindowState.Normal), WindowState)
 
             End Using
 
@@ -316,9 +316,6 @@ Public Class WindowGeneradorListadosConSistemaDialog
                 Handles ControlTextBoxSoloNombreFichero.ZValueChanged
 
         If Not String.IsNullOrWhiteSpace(ControlOpenFolderParaGuardarResultados.ZText) Then
-            Dim Ahora As DateTime
-            Ahora = DateTime.Now
-
             'Ruta y carpeta
             Dim Ruta As String
             Dim Nombre As String
@@ -367,7 +364,6 @@ Public Class WindowGeneradorListadosConSistemaDialog
         Dim icon As MessageBoxImage
         Dim DefaultResult As MessageBoxResult
         Dim Options As MessageBoxOptions
-        Dim ResultadoMessageBox As MessageBoxResult
 
         TituloBoxMensaje = "Ayuda - Contenidos"
         'Componer el mensaje
@@ -385,8 +381,7 @@ Public Class WindowGeneradorListadosConSistemaDialog
         icon = MessageBoxImage.Information
         DefaultResult = MessageBoxResult.OK
         Options = MessageBoxOptions.None
-        ResultadoMessageBox = MessageBox.Show(MensajeAmostrar, TituloBoxMensaje, Buttons, icon,
-                                            DefaultResult, Options)
+        MessageBox.Show(MensajeAmostrar, TituloBoxMensaje, Buttons, icon, DefaultResult, Options)
         Return MensajeAmostrar
     End Function
 
@@ -405,10 +400,6 @@ Public Class WindowGeneradorListadosConSistemaDialog
         Dim NombreFicheroDirSoloNombreSinExtension As String
         Dim NombreFicheroDirSoloExtension As String
         Dim NombreFicheroDir As String
-
-        Dim NombreFicheroDirTreeSoloRuta As String
-        Dim NombreFicheroDirTreeSoloNombreSinExtension As String
-        Dim NombreFicheroDirTreeSoloExtension As String
         Dim NombreFicheroDirTree As String
         Dim proceso As String
 
@@ -421,13 +412,9 @@ Public Class WindowGeneradorListadosConSistemaDialog
         NombreFicheroDir = Path.Combine(NombreFicheroDirSoloRuta, NombreFicheroDirSoloNombreSinExtension &
                                     NombreFicheroDirSoloExtension)
 
-        NombreFicheroDirTreeSoloRuta = NombreFicheroDirSoloRuta
-        NombreFicheroDirTreeSoloNombreSinExtension = NombreFicheroDirSoloNombreSinExtension
-        NombreFicheroDirTreeSoloExtension = NombreFicheroDirSoloExtension
-
         ' The tree listing adds Tree to the base name: lista.txt gives listaTree.txt in the same
         ' folder.
-        NombreFicheroDirTree = Path.Combine(NombreFicheroDirTreeSoloRuta, NombreFicheroDirTreeSoloNombreSinExtension &
+        NombreFicheroDirTree = Path.Combine(NombreFicheroDirSoloRuta, NombreFicheroDirSoloNombreSinExtension &
                                             "Tree" & NombreFicheroDirSoloExtension)
 
         Dim NombreFicheroDirNombreDeFichero As NombreDeFichero2020 = New NombreDeFichero2020(NombreFicheroDir)

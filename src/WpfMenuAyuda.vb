@@ -52,12 +52,11 @@ Friend NotInheritable Class WpfMenuAyuda
     ''' </summary>
     Private Sub AccionLanzaVentana(paramVentanaQueSeMuestra As Window)
         If paramVentanaQueSeMuestra IsNot Nothing Then
-            Dim ventanaQueSeMuestra = paramVentanaQueSeMuestra
             If Me.Owner IsNot Nothing Then
-                ventanaQueSeMuestra.Owner = Me.Owner
+                paramVentanaQueSeMuestra.Owner = Me.Owner
             End If
-            ventanaQueSeMuestra.ShowDialog()
-            ventanaQueSeMuestra.Close()
+            paramVentanaQueSeMuestra.ShowDialog()
+            paramVentanaQueSeMuestra.Close()
         End If
     End Sub
 
@@ -186,7 +185,7 @@ Friend NotInheritable Class WpfMenuAyuda
         Const icono = MessageBoxImage.Error
         Const defaultResult = MessageBoxResult.OK
         Const optionsFlags = MessageBoxOptions.None
-        Dim result = MessageBox.Show(mensajeAcomodado, CaptionWindows, button, icono, defaultResult, optionsFlags)
+        MessageBox.Show(mensajeAcomodado, CaptionWindows, button, icono, defaultResult, optionsFlags)
     End Sub
 #End Region 'VISUALIZAR VENTANAS DE AYUDA
 
