@@ -148,16 +148,16 @@ Public Class DirectorDeBusquedas
 
         '--- tengo ya el resultado de la busqueda, ahora muestro el texto encontrado
         ' si no hay resultados de busqueda, no se muestra nada...
-        Dim textoAMostarEnElInforme As String
+        Dim textoAMostrarEnElInforme As String
 
         Using miInformeDondeSeEncuentranLaPalabra As New PalabraEncontradasInforme(refDatosDeBusqueda)
 
             miInformeDondeSeEncuentranLaPalabra.ExecuteTrabajo()
-            textoAMostarEnElInforme = miInformeDondeSeEncuentranLaPalabra.ListadoGenerado
+            textoAMostrarEnElInforme = miInformeDondeSeEncuentranLaPalabra.ListadoGenerado
 
         End Using
 
-        Dll_Wpf_UC_Libreria_2020.Util.Lanzar.WpfLanzarNotepad.MostarTextoToNotePad(textoAMostarEnElInforme)
+        Dll_Wpf_UC_Libreria_2020.Util.Lanzar.WpfLanzarNotepad.MostarTextoToNotePad(textoAMostrarEnElInforme)
 
 
         ' Points the list at the current data before the entry is added.

@@ -324,7 +324,7 @@ Public Class MainWindow
     End Sub
     Private Sub MenuAyudaWikipediaPaginaInicioCmd_Executed(sender As Object, e As ExecutedRoutedEventArgs)
         Using Menu As New WpfMenuAyuda(Me)
-            Menu.AccionMenuAyudaWikypedia()
+            Menu.AccionMenuAyudaWikipedia()
         End Using
     End Sub
     Private Sub MenuAyudaLicenciaCmd_Executed(sender As Object, e As ExecutedRoutedEventArgs)

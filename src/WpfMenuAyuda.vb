@@ -83,7 +83,7 @@ Friend NotInheritable Class WpfMenuAyuda
         AccionLanzaVentana(ventanaAyudaContenidos)
     End Sub
 
-    Friend Sub AccionMenuAyudaWikypedia()
+    Friend Sub AccionMenuAyudaWikipedia()
         ' The address goes to the shell's default handler. No exception is caught here, so a
         ' failure reaches the caller.
         Process.Start("https://es.wikipedia.org/")
