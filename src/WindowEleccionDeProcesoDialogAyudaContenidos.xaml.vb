@@ -48,6 +48,7 @@ Public Class WindowEleccionDeProcesoDialogAyudaContenidos
     Private Sub InicializacionCamposFormulario()
         'CODIGO AL inicio de la ventana 
         '------------------------------
+        Me.textBoxContenidos.Text = GenerarTextoContenidos
     End Sub
 
     Private Sub LeerDatosVentanaDeIni()
